@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label_Current_Trigger_Signal As Label
+    Friend WithEvents Numbox_Memory_Exponent As NumericUpDown
+    Friend WithEvents RadioButton_Delayed_Reference As RadioButton
+    Friend WithEvents RadioButton_External_Reference As RadioButton
+    Friend WithEvents NumBox_Reference_Tau As NumericUpDown
+    Friend WithEvents NumBox_Reference_ClkExp As NumericUpDown
+    Friend WithEvents Numbox_Trigger_Threshold As NumericUpDown
+    Friend WithEvents Button_Activate_Int_Trigger As Button
+    Friend WithEvents Label_Reference_Delay As Label
+    Friend WithEvents ComboBox_Reference_SOP As ComboBox
+    Friend WithEvents Button_Set_Current_SOP As Button
+    Friend WithEvents Button_Set_Reference_SOP As Button
+    Friend WithEvents Label_Samples_Per_Block As Label
+    Friend WithEvents Label_ReferenceSOP As Label
+    Friend WithEvents UpdateTimer As Timer
+    Friend WithEvents Label_Threshold_In_Radians As Label
+    Friend WithEvents NumBox_Frequency As NumericUpDown
+    Friend WithEvents Label4 As Label
+    Friend WithEvents CheckBox_MultipleEvents As CheckBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label_Connected As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents NumBox_ATE As NumericUpDown
+    Friend WithEvents Label5 As Label
+    Friend WithEvents CLoseButton As Button
+    Friend WithEvents Button_Show_Sphere_Live As Button
+    Friend WithEvents LabelSamplingRate As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label_RecordingTime As Label
+    Friend WithEvents ComboBoxNormalization As ComboBox
+    Friend WithEvents Label22 As Label
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents CheckBoxTriggerEvent As CheckBox
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents Button_ShowOscilloscope As Button
+    Friend WithEvents GroupBoxGateTrigRisFal As GroupBox
+    Friend WithEvents RadioButtonIntGateTrig0 As RadioButton
+    Friend WithEvents RadioButtonIntGateTrig2 As RadioButton
+    Friend WithEvents RadioButtonIntGateTrig1 As RadioButton
+    Friend WithEvents RadioButtonIntGateTrigActLow1 As RadioButton
+    Friend WithEvents RadioButtonIntGateTrigActLow0 As RadioButton
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents RadioButtonExtGateTrigActLow1 As RadioButton
+    Friend WithEvents RadioButtonExtGateTrigActLow0 As RadioButton
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents RadioButtonExtGateTrig0 As RadioButton
+End Class

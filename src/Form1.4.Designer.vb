@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents RadioButtonPowGateTrigActLow0 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBoxPowerEvenctTrigGat As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButtonPowGateTrig0 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonPowGateTrig1 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonPowGateTrig2 As System.Windows.Forms.RadioButton
+    Friend WithEvents Button_Set_Current_Pow As System.Windows.Forms.Button
+    Friend WithEvents NumBox_PowTarget As System.Windows.Forms.NumericUpDown
+    Friend WithEvents NumBox_PowThreshold As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents AutoSaveFilesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ComboBoxSaveIndexFile As ToolStripComboBox
+    Friend WithEvents AutoAveragingAtLowInputPowerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ComboBoxAutoAveraging As ToolStripComboBox
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents CheckBoxSwitch2 As CheckBox
+    Friend WithEvents CheckBoxSwitch1 As CheckBox
+    Friend WithEvents CheckBoxSyncBNC1 As CheckBox
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents CheckBoxDispTable As CheckBox
+    Friend WithEvents OrientationOfS3ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripComboBoxS3Orientation As ToolStripComboBox
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents Button_Power_Distribution As Button
+    Friend WithEvents ToolStripPowerReference As ToolStripTextBox
+    Friend WithEvents LabelBNCDelay As Label
+    Friend WithEvents Label30 As Label
+    Friend WithEvents Label29 As Label
+    Friend WithEvents NumBoxBNCDelayClkExp As NumericUpDown
+    Friend WithEvents Label26 As Label
+    Friend WithEvents NumBoxBNCDelayTau As NumericUpDown
+    Friend WithEvents GroupBoxDispGating As GroupBox
+    Friend WithEvents Label28 As Label
+    Friend WithEvents Label27 As Label
+    Friend WithEvents CheckBoxExclDispFromGating As CheckBox
+    Friend WithEvents TabPage6 As TabPage
+    Friend WithEvents GroupBoxDemodulation As GroupBox
+    Friend WithEvents LabelMeasuermentDelay As Label
+    Friend WithEvents NumericUpDownMeasDelay As NumericUpDown
+    Friend WithEvents Label36 As Label
+    Friend WithEvents CheckBoxDifferentialMeas As CheckBox
+    Friend WithEvents Label35 As Label
+    Friend WithEvents GroupBoxModulation As GroupBox
+    Friend WithEvents LabelModulationPeriod As Label
+    Friend WithEvents NumericUpDownModulationPeriod As NumericUpDown
+    Friend WithEvents Label33 As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents NumericUpDownModulationDepth As NumericUpDown
+    Friend WithEvents LabelSensitiveModeEn As Label
+    Friend WithEvents HighSensitivityModeToolStripMenuItem As ToolStripMenuItem
+End Class
