@@ -12,9 +12,6 @@ Imports System.Numerics
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Const RegPowerLeftShift As Integer = &H24A
-    Private Const RegNormierung As Integer = &H22E
-    Private Const RegExtPowRef As Integer = &H226
 
     ''' <summary>
     ''' Runs a Mueller measurement. MeasDUT False records the reference output; True records the

@@ -4,8 +4,6 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Const RegPowTransFact As Int32 = 595
-    Const RegTriggerThreshold As Int32 = 603
 
     'Wird vom Windows Form-Designer benötigt.
 

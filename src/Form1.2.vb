@@ -509,30 +509,30 @@ Partial Public Class Form1
                 ' Samples after the trigger are copied to the front of the output, so the result
                 ' is ordered from the trigger onward. With exponent 10 and a trigger at 100, 924
                 ' samples are taken from index 101.
-                Array.Copy(TSCount, triggerpointer + 1, CurrentMemoryParameters.Data1, 0, Int((2 ^ LastMeasMemoryExponent) - triggerpointer))
+                Array.Copy(TSCount, triggerpointer + 1, CurrentMemoryParameters.Data1, 0, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer))
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
-                Array.Copy(TSBin1, triggerpointer + 1, CurrentMemoryParameters.Data2, 0, Int((2 ^ LastMeasMemoryExponent) - triggerpointer))
+                Array.Copy(TSBin1, triggerpointer + 1, CurrentMemoryParameters.Data2, 0, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer))
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
-                Array.Copy(TSBin2, triggerpointer + 1, CurrentMemoryParameters.Data3, 0, Int((2 ^ LastMeasMemoryExponent) - triggerpointer))
+                Array.Copy(TSBin2, triggerpointer + 1, CurrentMemoryParameters.Data3, 0, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer))
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
-                Array.Copy(TSBin3, triggerpointer + 1, CurrentMemoryParameters.Data4, 0, Int((2 ^ LastMeasMemoryExponent) - triggerpointer))
+                Array.Copy(TSBin3, triggerpointer + 1, CurrentMemoryParameters.Data4, 0, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer))
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
 
                 ' Samples recorded before the trigger are placed behind the post-trigger part.
-                Array.Copy(TSCount, 0, CurrentMemoryParameters.Data1, Int((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
+                Array.Copy(TSCount, 0, CurrentMemoryParameters.Data1, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
-                Array.Copy(TSBin1, 0, CurrentMemoryParameters.Data2, Int((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
+                Array.Copy(TSBin1, 0, CurrentMemoryParameters.Data2, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
-                Array.Copy(TSBin2, 0, CurrentMemoryParameters.Data3, Int((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
+                Array.Copy(TSBin2, 0, CurrentMemoryParameters.Data3, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
-                Array.Copy(TSBin3, 0, CurrentMemoryParameters.Data4, Int((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
+                Array.Copy(TSBin3, 0, CurrentMemoryParameters.Data4, CInt((2 ^ LastMeasMemoryExponent) - triggerpointer) - 1, triggerpointer)
                 ProgressBarTransfer.PerformStep()
                 Application.DoEvents()
 

@@ -2,7 +2,6 @@ Imports D2XX_Unit_NET
 Imports System.Runtime.InteropServices
 Imports MathNet.Numerics.LinearAlgebra
 Imports MathNet.Numerics.LinearAlgebra.Double
-Imports Microsoft.VisualBasic.CallType
 Imports MathNet.Numerics
 Imports System.IO
 Imports System.Math

@@ -327,7 +327,6 @@ Partial Public Class Form1
 
         ' ### BNCDelay Ende
 
-        Comm.WriteRegister(DevPM, Me.RegPowerTrigLevel, NumBox_TriggerPowerlvl.Value)
         Comm.WriteRegister(DevPM, 620, Me.PowerThreshForSOPTRig.Value)
         ' The power threshold and pre-trigger ratio are also kept in the settings, which are saved
         ' at the end of this method.

@@ -7,11 +7,6 @@ Imports D2XX_Unit_NET
 Partial Public Class Form1
     Inherits Form
 
-    ''' <summary>
-    ''' Power is split over this register (integer part) and the next one (fraction in 1/65536). For
-    ''' example, 12 and 32768 give 12.5 µW.
-    ''' </summary>
-    Private Const RegCurrentPowerInuW As Integer = &H20A
 
 #Region "PDL"
     ' PDL SUB
