@@ -16,6 +16,15 @@ Namespace My
             End Get
         End Property
 
+        ' Mono writes a setting that still holds its default value as an empty value, which reads
+        ' back wrong; assigning each value to itself before saving stores it as it is.
+        Protected Overrides Sub OnSettingsSaving(ByVal sender As Object, ByVal e As Global.System.ComponentModel.CancelEventArgs)
+            For Each Setting As Global.System.Configuration.SettingsProperty In Me.Properties
+                Me(Setting.Name) = Me(Setting.Name)
+            Next
+            MyBase.OnSettingsSaving(sender, e)
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("0")> _
         Public Property UseBinaryFiles() As Integer
             Get
