@@ -115,7 +115,7 @@ Namespace My
             End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("0")> _
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("1")> _
         Public Property LogFilePathIsApp() As Integer
             Get
                 Return CType(Me("LogFilePathIsApp"), Integer)

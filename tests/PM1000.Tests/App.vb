@@ -1,11 +1,15 @@
 Imports System.Reflection
 Imports System.Threading
 
+' One program instance serves all tests, one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs the program as its own start does (My.Application.Run, which shows the default Form1) on
 ''' one UI thread, and runs each test's steps on that thread, where the default form instances
 ''' live. A WinForms timer on that thread closes every message box the program shows and keeps its
-''' text in Messages; Answers, when not empty, chooses the button of the next boxes.
+''' text in Messages; Answers, when not empty, chooses the button of the next boxes. The device
+''' stand-in runs in-process: the PM on its LAN port 5025, all three instruments on USB port 15026.
 ''' </summary>
 Friend NotInheritable Class App
     Private Shared UiThread As Thread
@@ -14,15 +18,26 @@ Friend NotInheritable Class App
     Private Shared ReadOnly Gate As New Object()
     Private Shared ReadOnly MessageList As New List(Of String)
     Public Shared ReadOnly Answers As New Queue(Of DialogResult)
+    Public Shared Device As DeviceStandIn.StandIn
+    ''' <summary>The message boxes shown while the program started.</summary>
+    Public Shared StartMessages As List(Of String)
+    ''' <summary>The status text and the number of enabled device tabs right after the start.</summary>
+    Public Shared StartStatus As String
+    Public Shared StartEnabledTabs As Integer
 
     Public Shared Sub Start()
         SyncLock Gate
             If UiThread IsNot Nothing Then Return
+            Environment.SetEnvironmentVariable("PM1000_USB_PORT", "15026")
+            Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "pm1000-tests-" & Guid.NewGuid().ToString("N"))).FullName
+            Device = New DeviceStandIn.StandIn(DeviceStandIn.Light.Load(Nothing))
+            Device.Start(5025, 15026)
             UiThread = New Thread(AddressOf RunProgram)
+            UiThread.SetApartmentState(ApartmentState.STA)
+            UiThread.IsBackground = True
+            UiThread.Start()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf CloseProgram
         End SyncLock
-        UiThread.SetApartmentState(ApartmentState.STA)
-        UiThread.IsBackground = True
-        UiThread.Start()
         If Not Shown.Wait(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("the main window did not show")
     End Sub
 
@@ -34,11 +49,25 @@ Friend NotInheritable Class App
         PM1000.My.MyProject.Application.Run(New String() {})
     End Sub
 
+    ''' <summary>Closes the program's windows on their own thread, so none is left to a finalizer.</summary>
+    Private Shared Sub CloseProgram(sender As Object, e As EventArgs)
+        Try
+            Main.Invoke(Sub() Application.Exit())
+            UiThread.Join(5000)
+        Catch ex As Exception
+        End Try
+        Device.Stop()
+    End Sub
+
     Private Shared Sub WatchStart(sender As Object, e As EventArgs)
         Dim MainForm As Form = PM1000.My.MyProject.Forms.Form1
         If MainForm.Visible Then
             RemoveHandler Application.Idle, AddressOf WatchStart
             Main = MainForm
+            StartMessages = TakeMessages()
+            Dim Started As PM1000.Form1 = CType(MainForm, PM1000.Form1)
+            StartStatus = Started.Label_Connected.Text
+            StartEnabledTabs = Started.TabControl1.TabPages.Cast(Of TabPage).Count(Function(p) p.Enabled)
             Shown.Set()
         End If
     End Sub
@@ -85,6 +114,31 @@ Friend NotInheritable Class App
             Run(Sub() Application.DoEvents())
             Thread.Sleep(10)
         End While
+    End Sub
+
+    ''' <summary>Runs a Form1 handler (a Private Sub x(sender, e)) as its control's event would.</summary>
+    Public Shared Sub Handle(ByVal Target As Object, ByVal Handler As String)
+        Target.GetType().GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Target, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Connects the PM over LAN with the program's own Connect button, once.</summary>
+    Public Shared Sub ConnectLan()
+        Run(Sub()
+                Dim Main = Forms.Form1
+                If Main.DevPM.IsConnectedByLAN And Main.Label_Connected.Text = "Connected" Then Return
+                ' A USB disconnect leaves the LAN socket open but the window disconnected.
+                If Main.DevPM.IsConnectedByLAN Then Main.Comm.LAN_Disconnect(Main.DevPM)
+                Main.TextBoxLanDevice.Text = "127.0.0.1"
+                Handle(Main, "ButtonLanConnect_Click")
+            End Sub)
+    End Sub
+
+    ''' <summary>Sets light for the stand-in: samples "S1 S2 S3 DOP P" and dut_* lines.</summary>
+    Public Shared Sub SetLight(ByVal ParamArray Lines() As String)
+        Start()
+        Dim File As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(File, Lines)
+        Device.Locked(Sub() Device.Pm.Light = DeviceStandIn.Light.Load(File))
     End Sub
 
     Public Shared ReadOnly Property Forms As PM1000.My.MyProject.MyForms
