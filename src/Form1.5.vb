@@ -406,7 +406,7 @@ Start_Found6:
 
         ' 0 means Data1 holds power in µW shifted left by PowerLeftShift. Any other value means
         ' Data1 holds DOP scaled so that 32768 is 1.000.
-        If FileData1PowerDOP = 0 Then
+        If CurrentFileParametersFile.Data1PowerDOP = 0 Then
 
             ' For example, Data1 40000 with shift 2 gives 10000 µW, shown as 10.000 mW and 10.00
             ' dBm. A quotient above 65535 throws OverflowException in the UShort conversion, and

@@ -190,7 +190,7 @@ Partial Class SphereFR
         '
         'LabelNormalizationMode
         '
-        Me.LabelNormalizationMode.Location = New System.Drawing.Point(740, 185)
+        Me.LabelNormalizationMode.Location = New System.Drawing.Point(770, 185)
         Me.LabelNormalizationMode.Text = "-"
         Me.LabelNormalizationMode.AutoSize = True
         Me.LabelNormalizationMode.Name = "LabelNormalizationMode"

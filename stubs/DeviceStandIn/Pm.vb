@@ -436,7 +436,8 @@ Public Class Pm
         Dim Axis(2) As Double
         For Row As Integer = 0 To 2
             For Col As Integer = 0 To 2
-                Axis(Row) += CShort(Regs(688 + 3 * Row + Col) And &HFFFF) / 16384.0 * u(Col)
+                Dim Word As Integer = Regs(688 + 3 * Row + Col)
+                Axis(Row) += If(Word >= 32768, Word - 65536, Word) / 16384.0 * u(Col)
             Next
         Next
         Dim Radius As Integer = If(Regs(871) = 0, 300, Regs(871))

@@ -77,7 +77,9 @@ Public Class StandIn
                 End SyncLock
                 If Output.Count > 0 Then Stream.Write(Output.ToArray(), 0, Output.Count)
             Loop
+        Catch ex As IO.IOException
         Catch ex As Exception
+            Console.Error.WriteLine(ex)
         End Try
         Client.Close()
     End Sub
