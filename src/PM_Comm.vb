@@ -570,7 +570,7 @@ Public Class PM_Comm
                 If Dev.DevSocket.Available >= BytesToRead Then 'Data ready: readout
                     AllBytesRead = Dev.DevSocket.Receive(BufferArr)
                     For i As Integer = 0 To RegStop - RegStart
-                        BurstArr(i) = BufferArr(i) + BufferArr(i + 1) * 2 ^ 8
+                        BurstArr(i) = BufferArr(2 * i) + BufferArr(2 * i + 1) * 2 ^ 8
                     Next i
                     RetInt = 1
                 End If

@@ -133,6 +133,22 @@ Friend NotInheritable Class App
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Connects the PM over USB alone, as Form1_Load would list it and the user pick it in the
+    ''' USB device box (Form1_Load lists none on this machine, where the driver DLL is absent).
+    ''' </summary>
+    Public Shared Sub ConnectUsb()
+        Run(Sub()
+                Dim Main = Forms.Form1
+                If Main.DevPM.IsConnectedByLAN Then Main.Comm.LAN_Disconnect(Main.DevPM)
+                If Main.DevPM.IsConnectedByUSB Then Return
+                Main.ComPortBox1.Items.Clear()
+                Main.ComPortBox1.Items.Add("Please select device...")
+                Main.ComPortBox1.Items.Add("PM1000 STANDIN")
+                Main.ComPortBox1.SelectedIndex = 1
+            End Sub)
+    End Sub
+
     ''' <summary>Sets light for the stand-in: samples "S1 S2 S3 DOP P" and dut_* lines.</summary>
     Public Shared Sub SetLight(ByVal ParamArray Lines() As String)
         Start()
