@@ -18,6 +18,8 @@ Friend NotInheritable Class App
     Private Shared ReadOnly Gate As New Object()
     Private Shared ReadOnly MessageList As New List(Of String)
     Public Shared ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>File names for the next file dialogs; an empty one cancels the dialog.</summary>
+    Public Shared ReadOnly FileAnswers As New Queue(Of String)
     Public Shared Device As DeviceStandIn.StandIn
     ''' <summary>The message boxes shown while the program started.</summary>
     Public Shared StartMessages As List(Of String)
@@ -74,6 +76,7 @@ Friend NotInheritable Class App
 
     Private Shared Sub CloseMessageBoxes(sender As Object, e As EventArgs)
         For Each Box As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Box.GetType().Name = "DialogForm" Then AnswerFileDialog(Box)
             If Box.GetType().Name <> "MessageBoxForm" Then Continue For
             Dim Text As String = CStr(Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box))
             Dim Buttons() As Button = CType(Box.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box), Button())
@@ -85,6 +88,25 @@ Friend NotInheritable Class App
                 Choice.PerformClick()
             End SyncLock
         Next
+    End Sub
+
+    Private Shared Function Field(ByVal Owner As Object, ByVal Name As String) As Object
+        Return Owner.GetType().BaseType.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Owner)
+    End Function
+
+    Private Shared Sub AnswerFileDialog(ByVal Box As Form)
+        Dim Dialog As Object = Box.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box)
+        If Not TypeOf Dialog Is FileDialog OrElse Not Box.Visible Then Return
+        Dim Answer As String
+        SyncLock Gate
+            Answer = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), "")
+        End SyncLock
+        If Answer = "" Then
+            CType(Field(Dialog, "cancelButton"), Button).PerformClick()
+        Else
+            CType(Field(Dialog, "fileNameComboBox"), ComboBox).Text = Answer
+            CType(Field(Dialog, "openSaveButton"), Button).PerformClick()
+        End If
     End Sub
 
     ''' <summary>The texts of the message boxes shown so far; TakeMessages empties the list.</summary>
@@ -113,6 +135,18 @@ Friend NotInheritable Class App
         While DateTime.Now < Until
             Run(Sub() Application.DoEvents())
             Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Lets the program run until the condition holds between two timer ticks (a tick that lets
+    ''' messages through, as transfers do, is not yet finished), or fails.
+    ''' </summary>
+    Public Shared Sub WaitUntil(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 20)
+        Dim Until As DateTime = DateTime.Now.AddSeconds(Seconds)
+        While Not Run(Function() Not Forms.Form1.UpdateActive AndAlso Condition())
+            If DateTime.Now > Until Then Throw New TimeoutException("condition not reached")
+            Pump(100)
         End While
     End Sub
 

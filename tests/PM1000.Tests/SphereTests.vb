@@ -79,6 +79,7 @@ Public Class SphereTests
                                        Samples.Data4(i) = 58982
                                    Next
                                    Main.System_Filename = IO.Path.Combine(IO.Path.GetTempPath(), "sphere" & Extension)
+                                   Main.CancelTransfer = False
                                    Main.FileIO.SaveData(Samples)
                                    Main.OpenSphereFr()
                                    App.Forms.SphereFR.RadioButtonFile.Checked = True
