@@ -31,7 +31,7 @@ Public Class SweepLU1000
 
     End Sub
 
-    Private Sub LU_Refresh()
+    Private Sub LU_Refresh() Handles Button_LU_Refresh.Click
 
         Dim numDevs As Integer
         Dim strDescription As String
@@ -83,30 +83,31 @@ Public Class SweepLU1000
             Form1.LogString = Form1.LogString & "USB_Connect called at " & Date.Now.ToString("yyyy/MM/dd HH:mm:ss") & vbCr
             Form1.LogString = Form1.LogString & "EPS_Description = " & EPS_Description & vbCr
 
-            Form1.Comm.FT_Connect("LU", EPS_Description)
+            Form1.DevLU.DevDescr = EPS_Description
+            Form1.Comm.USB_Connect(Form1.DevLU)
 
             ' Wait until device has started
-            Form1.Comm.ReadRegister("LU", 1, DummyLU)
-            Form1.Comm.ReadRegister("LU", 1, DummyLU)
+            Form1.Comm.ReadRegister(Form1.DevLU, 1, DummyLU)
+            Form1.Comm.ReadRegister(Form1.DevLU, 1, DummyLU)
             ' Polls every 10 ms until register 1 reads 0. DoEvents keeps the form responsive while
             ' waiting.
             While DummyLU > 0
                 Application.DoEvents()
                 Sleep(10)
 
-                Form1.Comm.ReadRegister("LU", 1, DummyLU)
+                Form1.Comm.ReadRegister(Form1.DevLU, 1, DummyLU)
 
             End While
             Dim xx As Integer
             For xx = 0 To 15
-                Form1.Comm.ReadRegister("LU", CUShort(68 + xx), Dummy1)
+                Form1.Comm.ReadRegister(Form1.DevLU, CUShort(68 + xx), Dummy1)
                 ' Each register packs two characters, high byte first. 16 registers give 32
                 ' characters.
                 ModuleTypeString = ModuleTypeString & Chr(Dummy1 >> 8) & Chr(Dummy1 Mod 256)
             Next xx
-            Form1.Comm.ReadRegister("LU", 65, SerialNumber)
-            Form1.Comm.ReadRegister("LU", 64, FirmwareBCD)
-            Form1.Comm.ReadRegister("LU", 2, NoOfLasers)
+            Form1.Comm.ReadRegister(Form1.DevLU, 65, SerialNumber)
+            Form1.Comm.ReadRegister(Form1.DevLU, 64, FirmwareBCD)
+            Form1.Comm.ReadRegister(Form1.DevLU, 2, NoOfLasers)
 
             RichTextBox1.Text = EPS_Description
             RichTextBox1.AppendText(vbCr & "Device Firmware Version: ")
@@ -119,19 +120,19 @@ Public Class SweepLU1000
             RichTextBox1.AppendText(vbCr & NoOfLasers & " Laser(s) installed.")
 
             'Get L1 min. and max. wavelength
-            Form1.Comm.ReadRegister("LU", 210, Dummy1)
-            Form1.Comm.ReadRegister("LU", 211, Dummy2)
+            Form1.Comm.ReadRegister(Form1.DevLU, 210, Dummy1)
+            Form1.Comm.ReadRegister(Form1.DevLU, 211, Dummy2)
             ' Integer THz sits in the first register and the fraction in 1/10000 THz in the
             ' second. Example: 191 and 3500 give 191.35 THz. "/" is floating division, so the
             ' fraction is kept.
             L1MinFrequency = Dummy1 + Dummy2 / 10000
             RichTextBox1.AppendText(vbCr & "Min. Frequency: " & Format(L1MinFrequency, "000.00 THz"))
-            Form1.Comm.ReadRegister("LU", 212, Dummy1)
-            Form1.Comm.ReadRegister("LU", 213, Dummy2)
+            Form1.Comm.ReadRegister(Form1.DevLU, 212, Dummy1)
+            Form1.Comm.ReadRegister(Form1.DevLU, 213, Dummy2)
             L1MaxFrequency = Dummy1 + Dummy2 / 10000
             RichTextBox1.AppendText(vbCr & "Max. Frequency: " & Format(L1MaxFrequency, "000.00 THz"))
             'Get grid spacing
-            Form1.Comm.ReadRegister("LU", 180, L1CurrentGridSpacing)
+            Form1.Comm.ReadRegister(Form1.DevLU, 180, L1CurrentGridSpacing)
             ' The register counts 0.1 GHz units, so 500 shows as 50.00 GHz.
             RichTextBox1.AppendText(vbCr & "Grid Spacing: " & Format(L1CurrentGridSpacing / 10, "000.00 GHz"))
             'Calculate and display max. channel numbers
@@ -246,8 +247,8 @@ Public Class SweepLU1000
 
                     ' Reads back the frequency actually set, in the same integer plus 1/10000 THz
                     ' encoding.
-                    Form1.Comm.ReadRegister("LU", 192, Dummy1)
-                    Form1.Comm.ReadRegister("LU", 193, Dummy2)
+                    Form1.Comm.ReadRegister(Form1.DevLU, 192, Dummy1)
+                    Form1.Comm.ReadRegister(Form1.DevLU, 193, Dummy2)
                     L1ChannelFrequency = Dummy1 + Dummy2 / 10000
                     'Save laser frequency
                     wroteString = vbCr & "laserfreq_thz(" & i & ") = " & L1ChannelFrequency.ToString("000.0000", System.Globalization.CultureInfo.InvariantCulture) & ";"

@@ -157,6 +157,11 @@ Public Class Pm
 
     Public Overrides Function Read(ByVal Address As Integer) As UShort
         Select Case Address
+            Case 512
+                ' Alarms: a write of 0 clears the stored bits; overrange (bit 1) above reg 646 µW and
+                ' underrange (bit 2) without light hold while the light does.
+                Dim P As Double = Live()(0)
+                Return CUShort(Regs(512) Or If(P > Regs(646), 2, 0) Or If(P < 0.001, 4, 0))
             Case 522, 523, 705, 706
                 Dim P As Double = Math.Min(65535, Live()(0))
                 Return If(Address Mod 2 = 0 Xor Address >= 705, CUShort(Math.Floor(P)), CUShort(Math.Floor((P - Math.Floor(P)) * 65536)))
