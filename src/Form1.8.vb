@@ -200,9 +200,10 @@ Partial Public Class Form1
                     Next
                 Next i
 
-                ' This register is saved without the 2^15 offset.
+                ' This register is saved signed like the coefficients, as the load adds 2^15 back
+                ' to every line.
                 Comm.ReadRegister(DevPM, RegUserCalFP, DummyInt)
-                tempString = CStr(DummyInt) & vbCr
+                tempString = CStr(DummyInt - 2 ^ 15) & vbCr
                 For ii = 0 To tempString.Length - 1
                     MyBinaryWriter.Write(tempString(ii))
                 Next
