@@ -183,12 +183,23 @@ Friend NotInheritable Class App
             End Sub)
     End Sub
 
-    ''' <summary>Sets light for the stand-in: samples "S1 S2 S3 DOP P" and dut_* lines.</summary>
+    ''' <summary>
+    ''' Sets the stand-in's light (samples "S1 S2 S3 DOP P" and dut_* lines) and returns what
+    ''' earlier tests turned back to rest: EPS plates at 0 V, the PM's G matrix the identity.
+    ''' </summary>
     Public Shared Sub SetLight(ByVal ParamArray Lines() As String)
         Start()
         Dim File As String = IO.Path.GetTempFileName()
         IO.File.WriteAllLines(File, Lines)
-        Device.Locked(Sub() Device.Pm.Light = DeviceStandIn.Light.Load(File))
+        Device.Locked(Sub()
+                          Device.Pm.Light = DeviceStandIn.Light.Load(File)
+                          For Channel As Integer = 0 To 15
+                              Device.Eps.Regs(50 + Channel) = 8192
+                          Next
+                          For Element As Integer = 0 To 15
+                              Device.Pm.Regs(790 + Element) = If(Element Mod 5 = 0, 49152US, 32768US)
+                          Next
+                      End Sub)
     End Sub
 
     Public Shared ReadOnly Property Forms As PM1000.My.MyProject.MyForms

@@ -91,9 +91,9 @@ Public Class ConnectTests
                                                      Return Values
                                                  End Function)
                                Comm.WriteRegister(Dev, 871, 300)
-                               Dim Mask As UShort
-                               Comm.ReadRegister(Dev, 874, Mask)
-                               Dim Tile As Integer = Enumerable.Range(0, 16).First(Function(t) (Mask >> t And 1) = 1)
+                               Dim Mask(1) As UShort
+                               Comm.ReadRegister(Dev, {874US, 875US}, Mask)
+                               Dim Tile As Integer = Enumerable.Range(0, 25).First(Function(t) ((CInt(Mask(1)) << 16 Or Mask(0)) >> t And 1) = 1)
                                Dim Tiles = Both(Function()
                                                     Dim Values(4095) As Byte
                                                     Comm.ReadRegisterFr(Dev, Tile, Values)
