@@ -10,8 +10,8 @@ Public Class Speed_Distribution_Form
 
     Public Sub New()
         MyBase.New()
-        Me.NumBoxShiftBits = New NumericUpDown With {.Location = New Point(420, 12), .Size = New Size(60, 20), .Maximum = 15, .Name = "NumBoxShiftBits"}
-        Me.LabelShiftBits = New Label With {.Location = New Point(330, 15), .AutoSize = True, .Text = "Shift bits", .Name = "LabelShiftBits"}
+        Me.NumBoxShiftBits = New NumericUpDown With {.Location = New Point(410, 12), .Size = New Size(60, 20), .Maximum = 15, .Name = "NumBoxShiftBits"}
+        Me.LabelShiftBits = New Label With {.Location = New Point(345, 15), .AutoSize = True, .Text = "Shift bits", .Name = "LabelShiftBits"}
         Me.Controls.Add(Me.NumBoxShiftBits)
         Me.Controls.Add(Me.LabelShiftBits)
         Me.Text = "SOP Speed Distribution"
