@@ -1,6 +1,12 @@
 ''' <summary>Settings that Form1's handlers and timer write to the PM: each checked in the stand-in's registers.</summary>
 Public Class SettingsTests
     Private Shared Function Reg(ByVal Address As Integer) As Integer
+        ' Writes need no answer; a read through the program's own link returns only after the
+        ' stand-in has handled every write sent before it.
+        App.Run(Sub()
+                    Dim Serial As Integer
+                    App.Forms.Form1.Comm.ReadRegister(App.Forms.Form1.DevPM, 645, Serial)
+                End Sub)
         Dim Value As Integer
         App.Device.Locked(Sub() Value = App.Device.Pm.Regs(Address))
         Return Value
