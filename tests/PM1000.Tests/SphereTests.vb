@@ -8,7 +8,10 @@ Public Class SphereTests
 
     Private Shared Sub ShowLiveSphere()
         App.ConnectLan()
-        App.Run(Sub() App.Handle(App.Forms.Form1, "Button_Show_Sphere_Live_Click"))
+        App.Run(Sub()
+                    App.Forms.Form1.ComboBoxNormalization.SelectedIndex = 1
+                    App.Handle(App.Forms.Form1, "Button_Show_Sphere_Live_Click")
+                End Sub)
         App.Pump(1500)
     End Sub
 
