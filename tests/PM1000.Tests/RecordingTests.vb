@@ -17,6 +17,7 @@ Public Class RecordingTests
                     If Main.GUI_SDRAM_IsActive Then App.Handle(Main, "Button_Activate_Int_Trigger_Click")
                     Main.CheckBoxAutoPowerLeftShift.Checked = False
                     Main.NumBox_PowerLeftShift.Value = 5
+                    Main.ComboBoxNormalization.SelectedIndex = 1
                     Main.Numbox_Memory_Exponent.Value = Exponent
                     Main.CheckBoxTriggerEvent.Checked = Events
                     Main.CheckBox_MultipleEvents.Checked = Multiple
