@@ -18,6 +18,7 @@ Public Class RecordingTests
                     Main.CheckBoxAutoPowerLeftShift.Checked = False
                     Main.NumBox_PowerLeftShift.Value = 5
                     Main.ComboBoxNormalization.SelectedIndex = 1
+                    Main.NumBox_ATE.Value = 10
                     Main.Numbox_Memory_Exponent.Value = Exponent
                     Main.CheckBoxTriggerEvent.Checked = Events
                     Main.CheckBox_MultipleEvents.Checked = Multiple
