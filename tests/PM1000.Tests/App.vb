@@ -8,7 +8,7 @@ Imports System.Threading
 ''' Runs the program as its own start does (My.Application.Run, which shows the default Form1) on
 ''' one UI thread, and runs each test's steps on that thread, where the default form instances
 ''' live. A WinForms timer on that thread closes every message box the program shows and keeps its
-''' text in Messages; Answers, when not empty, chooses the button of the next boxes. The device
+''' text in Messages, answering OK where the box has it. The device
 ''' stand-in runs in-process: the PM on its LAN port 5025, all three instruments on USB port 15026.
 ''' </summary>
 Friend NotInheritable Class App
@@ -17,7 +17,6 @@ Friend NotInheritable Class App
     Private Shared Main As Form
     Private Shared ReadOnly Gate As New Object()
     Private Shared ReadOnly MessageList As New List(Of String)
-    Public Shared ReadOnly Answers As New Queue(Of DialogResult)
     ''' <summary>File names for the next file dialogs; an empty one cancels the dialog.</summary>
     Public Shared ReadOnly FileAnswers As New Queue(Of String)
     Public Shared Device As DeviceStandIn.StandIn
@@ -82,8 +81,7 @@ Friend NotInheritable Class App
             Dim Buttons() As Button = CType(Box.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box), Button())
             SyncLock Gate
                 MessageList.Add(Text)
-                Dim Wanted As DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-                Dim Choice As Button = Buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.DialogResult = Wanted)
+                Dim Choice As Button = Buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.DialogResult = DialogResult.OK)
                 If Choice Is Nothing Then Choice = Buttons.First(Function(b) b IsNot Nothing)
                 Choice.PerformClick()
             End SyncLock
