@@ -195,7 +195,7 @@ Public Class Pm
                 If Address = 734 Then Return Words(0)
                 Return CUShort((CInt(Words(Address - 734)) - 32768) And &HFFFF)
             Case 741, 743
-                Return HistogramWord(Address, Regs(742))
+                Return HistogramWord(Histogram(Address), Regs(742))
             Case 874
                 DrawLiveSample()
                 Return CUShort(TileFlags And &HFFFF)
@@ -379,8 +379,9 @@ Public Class Pm
                 Output.AddRange(Tiles(Tile))
                 TileFlags = TileFlags And Not (1 << Tile)
             Case &H6A8B, &H6A8C
+                Dim Counts() As Long = Histogram(If(Value = &H6A8B, 743, 741))
                 For Address As Integer = Regs(617) To Regs(619)
-                    AddWord(Output, HistogramWord(If(Value = &H6A8B, 743, 741), CUShort(Address)), True)
+                    AddWord(Output, HistogramWord(Counts, CUShort(Address)), True)
                 Next
         End Select
     End Sub
@@ -399,19 +400,19 @@ Public Class Pm
     Protected Overrides Sub BurstFrame(ByVal Index As Integer, ByVal Value As UShort, ByVal Output As List(Of Byte))
         BurstSetup(Index And 3) = Value
         If Index = 3 Then
+            Dim Counts() As Long = Histogram(Value)
             For Address As Integer = BurstSetup(1) To BurstSetup(2)
-                AddWord(Output, HistogramWord(Value, CUShort(Address)), True)
+                AddWord(Output, HistogramWord(Counts, CUShort(Address)), True)
             Next
         End If
     End Sub
 
     ''' <summary>
-    ''' A 16-bit word of a 48-bit histogram bin over the light's samples (741 power, 743 SOP
-    ''' speed): address bits 15-14 choose bits 47-32, 31-16 or 15-0, bits 0-9 the bin.
+    ''' The 1024 bins of a histogram over the light's samples: 741 power (P·1024/reg 646), 743 SOP
+    ''' speed (the angle to the sample before, ·1024·2^reg 746/π).
     ''' </summary>
-    Private Function HistogramWord(ByVal DataRegister As Integer, ByVal Address As UShort) As UShort
-        Dim Wanted As Integer = Address And &H3FF
-        Dim Count As Long = 0
+    Private Function Histogram(ByVal DataRegister As Integer) As Long()
+        Dim Counts(1023) As Long
         Dim n As Integer = Light.Samples.Count
         Dim Before() As Double = Observe(Light.Samples(n - 1))
         For i As Integer = 0 To n - 1
@@ -424,10 +425,15 @@ Public Class Pm
                 Dim Angle As Double = Math.Acos(Math.Max(-1, Math.Min(1, a(0) * b(0) + a(1) * b(1) + a(2) * b(2))))
                 Bin = CInt(Math.Min(1023, Math.Floor(Angle * 1024 * 2 ^ Regs(746) / Math.PI)))
             End If
-            If Bin = Wanted Then Count += 1
+            Counts(Bin) += 1
             Before = S
         Next
-        Return CUShort(Count >> (16 * (Address >> 14 And 3)) And &HFFFF)
+        Return Counts
+    End Function
+
+    ''' <summary>A 16-bit word of a 48-bit bin: address bits 15-14 choose bits 47-32, 31-16 or 15-0, bits 0-9 the bin.</summary>
+    Private Shared Function HistogramWord(ByVal Counts() As Long, ByVal Address As UShort) As UShort
+        Return CUShort(Counts(Address And &H3FF) >> (16 * (Address >> 14 And 3)) And &HFFFF)
     End Function
 
     ''' <summary>
