@@ -10,6 +10,8 @@ Imports System.Threading
 ''' live. A WinForms timer on that thread closes every message box the program shows and keeps its
 ''' text in Messages, answering OK where the box has it. The device
 ''' stand-in runs in-process: the PM on its LAN port 5025, all three instruments on USB port 15026.
+''' The working folder holds the driver file that Form1_Load looks for, so the program lists the
+''' stand-in's USB devices and connects its PM as it starts.
 ''' </summary>
 Friend NotInheritable Class App
     Private Shared UiThread As Thread
@@ -22,8 +24,10 @@ Friend NotInheritable Class App
     Public Shared Device As DeviceStandIn.StandIn
     ''' <summary>The message boxes shown while the program started.</summary>
     Public Shared StartMessages As List(Of String)
-    ''' <summary>The status text and the number of enabled device tabs right after the start.</summary>
+    ''' <summary>The status text, the USB device box and the enabled device tabs right after the start.</summary>
     Public Shared StartStatus As String
+    Public Shared StartUsbDevices As List(Of String)
+    Public Shared StartUsbDevice As String
     Public Shared StartEnabledTabs As Integer
 
     Public Shared Sub Start()
@@ -31,6 +35,8 @@ Friend NotInheritable Class App
             If UiThread IsNot Nothing Then Return
             Environment.SetEnvironmentVariable("PM1000_USB_PORT", "15026")
             Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "pm1000-tests-" & Guid.NewGuid().ToString("N"))).FullName
+            ' MONO_IOMAP maps the backslashes when a file is made, so a plain touch makes it.
+            Process.Start(New ProcessStartInfo("touch", """C:\WINDOWS\System32\FTD2XX.DLL""") With {.UseShellExecute = False}).WaitForExit()
             Device = New DeviceStandIn.StandIn(DeviceStandIn.Light.Load(Nothing))
             Device.Start(5025, 15026)
             UiThread = New Thread(AddressOf RunProgram)
@@ -68,6 +74,8 @@ Friend NotInheritable Class App
             StartMessages = TakeMessages()
             Dim Started As PM1000.Form1 = CType(MainForm, PM1000.Form1)
             StartStatus = Started.Label_Connected.Text
+            StartUsbDevices = Started.ComPortBox1.Items.Cast(Of String).ToList()
+            StartUsbDevice = Started.ComPortBox1.Text
             StartEnabledTabs = Started.TabControl1.TabPages.Cast(Of TabPage).Count(Function(p) p.Enabled)
             Shown.Set()
         End If
@@ -153,10 +161,14 @@ Friend NotInheritable Class App
         Target.GetType().GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Target, {Nothing, EventArgs.Empty})
     End Sub
 
-    ''' <summary>Connects the PM over LAN with the program's own Connect button, once.</summary>
+    ''' <summary>
+    ''' Connects the PM over LAN with the program's own Connect button, once, after Device >
+    ''' Disconnect where the PM is connected over USB.
+    ''' </summary>
     Public Shared Sub ConnectLan()
         Run(Sub()
                 Dim Main = Forms.Form1
+                If Main.DevPM.IsConnectedByUSB Then Handle(Main, "DisconnectToolStripMenuItem_Click")
                 If Main.DevPM.IsConnectedByLAN And Main.Label_Connected.Text = "Connected" Then Return
                 ' A USB disconnect leaves the LAN socket open but the window disconnected.
                 If Main.DevPM.IsConnectedByLAN Then Main.Comm.LAN_Disconnect(Main.DevPM)
@@ -165,19 +177,14 @@ Friend NotInheritable Class App
             End Sub)
     End Sub
 
-    ''' <summary>
-    ''' Connects the PM over USB alone, as Form1_Load would list it and the user pick it in the
-    ''' USB device box (Form1_Load lists none on this machine, where the driver DLL is absent).
-    ''' </summary>
+    ''' <summary>Connects the PM over USB alone, picking the entry that Form1_Load listed in the USB device box.</summary>
     Public Shared Sub ConnectUsb()
         Run(Sub()
                 Dim Main = Forms.Form1
                 If Main.DevPM.IsConnectedByLAN Then Main.Comm.LAN_Disconnect(Main.DevPM)
                 If Main.DevPM.IsConnectedByUSB Then Return
-                Main.ComPortBox1.Items.Clear()
-                Main.ComPortBox1.Items.Add("Please select device...")
-                Main.ComPortBox1.Items.Add("PM1000 STANDIN")
-                Main.ComPortBox1.SelectedIndex = 1
+                Main.ComPortBox1.SelectedIndex = 0
+                Main.ComPortBox1.SelectedItem = "PM1000 STANDIN"
             End Sub)
     End Sub
 

@@ -61,10 +61,7 @@ Public Class ConnectTests
         App.ConnectLan()
         Dim Seen = App.Run(Function()
                                Dim Main = App.Forms.Form1
-                               Main.ComPortBox1.Items.Clear()
-                               Main.ComPortBox1.Items.Add("Please select device...")
-                               Main.ComPortBox1.Items.Add("PM1000 STANDIN")
-                               Main.ComPortBox1.SelectedIndex = 1
+                               Main.ComPortBox1.SelectedItem = "PM1000 STANDIN"
                                Dim Comm = Main.Comm, Dev = Main.DevPM
                                ' Both links are open; the dispatchers take LAN first, so USB is read with the LAN flag off.
                                Dim Both = Function(Read As Func(Of Object)) As Object()

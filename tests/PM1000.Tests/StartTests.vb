@@ -1,9 +1,11 @@
 Public Class StartTests
     <Fact>
-    Public Sub ProgramStartsInDemoModeWithDeviceTabsDisabled()
+    Public Sub ProgramStartListsTheUsbPmAndConnectsIt()
         App.Start()
-        Assert.Equal("Disconnected", App.StartStatus)
-        Assert.Equal(0, App.StartEnabledTabs)
-        Assert.Contains("ERROR: Driver not installed or device not connected.", App.StartMessages)
+        Assert.Equal({"Please select device...", "PM1000 STANDIN"}, App.StartUsbDevices)
+        Assert.Equal("PM1000 STANDIN", App.StartUsbDevice)
+        Assert.Equal("Connected", App.StartStatus)
+        Assert.True(App.StartEnabledTabs > 0)
+        Assert.DoesNotContain("ERROR: Driver not installed or device not connected.", App.StartMessages)
     End Sub
 End Class
