@@ -41,8 +41,9 @@ Public Class HistogramForm
         Return Form1.DevPM.IsConnectedByLAN Or Form1.DevPM.IsConnectedByUSB
     End Function
 
+    ''' <summary>Only the user's change in a shown window writes; building or filling it does not.</summary>
     Protected Function SettingByUser() As Boolean
-        Return Not ShowingValues And DeviceConnected()
+        Return Visible And Not ShowingValues And DeviceConnected()
     End Function
 
     Private Sub HistogramForm_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged

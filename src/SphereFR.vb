@@ -126,7 +126,7 @@ Public Class SphereFR
     End Sub
 
     Private Sub ButtonLoadFile_Click(sender As Object, e As EventArgs) Handles ButtonLoadFile.Click
-        Dim Dialog As New OpenFileDialog With {.Filter = "Data files (*.bin;*.txt)|*.bin;*.txt|All files (*.*)|*.*"}
+        Dim Dialog As New OpenFileDialog With {.Filter = "Data files (*.bin;*.txt)|*.bin;*.txt"}
         If Dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
         Form1.System_Filename = Dialog.FileName
         RadioButtonFile.Checked = True

@@ -52,12 +52,39 @@ Public Class HistogramTests
     End Sub
 
     <Fact>
+    Public Sub ConnectKeepsTheHistogramClocksAndTheWindowsShowThem()
+        App.Run(Sub()
+                    ' New windows, as GUI_Initialize makes them at the first connect.
+                    If App.Forms.Form1.DevPM.IsConnectedByUSB Then App.Handle(App.Forms.Form1, "DisconnectToolStripMenuItem_Click")
+                    App.Forms.Speed_Distribution_Form = Nothing
+                    App.Forms.Power_Distribution_Form = Nothing
+                    App.Device.Pm.Regs(748) = 5 + 3 * 64
+                    App.Device.Pm.Regs(750) = 2 + 1 * 64
+                    App.ConnectUsb()
+                End Sub)
+        Dim Connected() As Integer = {App.Device.Pm.Regs(748), App.Device.Pm.Regs(750)}
+        Dim Shown = App.Run(Function()
+                                Dim Main = App.Forms.Form1, Speed = App.Forms.Speed_Distribution_Form, Power = App.Forms.Power_Distribution_Form
+                                App.Handle(Main, "Button_SOP_Speed_Click")
+                                App.Handle(Main, "Button_Power_Distribution_Click")
+                                Dim Boxes() As Decimal = {Speed.NumBoxHistTau.Value, Speed.NumBoxHistClkexp.Value, Power.NumBoxHistTau.Value, Power.NumBoxHistClkexp.Value}
+                                Power.NumBoxHistClkexp.Value = 2
+                                Speed.Close()
+                                Power.Close()
+                                Return Boxes
+                            End Function)
+        Assert.Equal({5 + 3 * 64, 2 + 1 * 64}, Connected)
+        Assert.Equal({6D, 3D, 3D, 1D}, Shown)
+        Assert.Equal(2 + 2 * 64, CInt(App.Device.Pm.Regs(750)))
+    End Sub
+
+    <Fact>
     Public Sub LanBurstDecodesEveryWordLikeUsb()
         SetSteppingLight()
-        App.ConnectUsb()
         App.ConnectLan()
         Dim Bursts = App.Run(Function()
                                  Dim Main = App.Forms.Form1
+                                 Main.ComPortBox1.SelectedItem = "PM1000 STANDIN"
                                  Dim Lan(1023), Usb(1023) As UShort
                                  Main.Comm.ReadRegisterBurstLAN(Main.DevPM, 742, 0, 1023, 743, Lan)
                                  Main.Comm.ReadRegisterBurstUSB(Main.DevPM, 742, 0, 1023, 743, Usb)
