@@ -25,6 +25,7 @@ Public Class Pm
     Private TableArmed As Boolean
     Private EventsTarget, EventsDone As Integer
     Private WalkPos, ArmPos As Long
+    Private ArmSeconds As Double
     Private ReadOnly Tiles(24)() As Byte
     Private TileFlags As Integer
     Private ReadOnly BurstSetup(3) As UShort
@@ -183,11 +184,11 @@ Public Class Pm
                 Return Clamp(TriggerSignal(Unit(Live()), ReferenceSop()))
             Case 612, 613
                 Return Clamp((CInt(Regs(676)) + Regs(677) + Regs(678) + Regs(679)) / 4 + Live()(0))
-            Case 584
+            Case 584, 590
+                If Busy And Not EventMode Then RecordContinuous()
+                If Address = 590 Then Return CUShort(EventsDone Mod (1 << (26 - MemoryExponent())))
                 If Busy And EventMode Then RecordNextEvent()
                 Return CUShort(If(Busy, 1, 0) Or If(TableArmed, &H20, 0))
-            Case 590
-                Return CUShort(EventsDone Mod (1 << (26 - MemoryExponent())))
             Case 708
                 Return CUShort(Regs(708) Or If(Regs(708) = 1, 4, 0))
             Case 734 To 737
@@ -214,6 +215,7 @@ Public Class Pm
             Case 584
                 If (Value And 1) = 1 Then
                     If Busy Or TableArmed Then
+                        If Busy And Not EventMode Then RecordContinuous()
                         Busy = False
                         TableArmed = False
                     Else
@@ -246,6 +248,7 @@ Public Class Pm
         Blocks.Clear()
         EventsDone = 0
         ArmPos = LiveIndex()
+        ArmSeconds = Clock.Elapsed.TotalSeconds
         WalkPos = ArmPos
         If (Control And &H20) <> 0 Then
             TableArmed = True
@@ -254,10 +257,23 @@ Public Class Pm
             EventsTarget = If((Control And &H18) <> 0, Regs(594) + 1, 1)
             Busy = True
         Else
-            ' Continuous: block 0 holds 2^E samples one after another.
             EventMode = False
-            Blocks(0) = NewBlock(ArmPos)
+            Busy = True
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A continuous recording in real time, one sample each 10 ns · 2^ATE: the blocks of 2^E samples
+    ''' completed by now, each continuing the light where the one before ended, until the memory is full.
+    ''' </summary>
+    Private Sub RecordContinuous()
+        Dim Size As Integer = 1 << MemoryExponent(), Ring As Integer = 1 << (26 - MemoryExponent())
+        Dim Completed As Double = (Clock.Elapsed.TotalSeconds - ArmSeconds) / (Size * 0.00000001 * 2 ^ Regs(513))
+        While EventsDone < Math.Min(Ring, Math.Floor(Completed))
+            Blocks(EventsDone) = NewBlock(ArmPos + CLng(EventsDone) * Size)
+            EventsDone += 1
+        End While
+        If EventsDone >= Ring Then Busy = False
     End Sub
 
     ''' <summary>The EPS runs its table: one sample per table row, then the recording ends.</summary>

@@ -52,21 +52,36 @@ Public Class RecordingTests
     End Sub
 
     <Fact>
-    Public Sub ContinuousRecordingFillsBlockZeroAndTheScopeShowsIt()
+    Public Sub ContinuousRecordingAutoSavesEachCompletedBlockContinuingTheLight()
         Prepare(10, False, False, False)
-        ShowScope(True)
-        Record()
-        Dim Seen = App.Run(Function()
-                               Dim Memory = App.Forms.Form1.CurrentMemoryParameters
-                               Return New With {.Powers = Memory.Data1.Take(1023).Distinct().OrderBy(Function(v) v).ToArray(),
-                                                .S1 = Memory.Data2.Take(1023).Distinct().OrderBy(Function(v) v).ToArray(),
-                                                .Scope = App.Forms.Oscilloscope.LocalDataParameters Is Memory,
-                                                .Button = App.Forms.Form1.Button_Activate_Int_Trigger.Text}
-                           End Function)
-        ShowScope(False)
-        Assert.Equal({3200US, 32000US}, Seen.Powers)
-        Assert.Equal({32768US, 65535US}, Seen.S1)
-        Assert.True(Seen.Scope)
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        App.FileAnswers.Enqueue(IO.Path.Combine(Folder, "cont.bin"))
+        App.Run(Sub()
+                    App.Handle(App.Forms.Form1, "Button_Activate_Int_Trigger_Click")
+                    App.Handle(App.Forms.Form1, "ButtonStartSaving_Click")
+                End Sub)
+        App.Pump(500)
+        App.Run(Sub() App.Handle(App.Forms.Form1, "Button_Activate_Int_Trigger_Click"))
+        App.WaitUntil(Function() App.Forms.Form1.ButtonStartSaving.Text = "Start Saving", 60)
+        Dim Blocks As Integer = App.Device.Pm.Read(590)
+        Dim Files = Enumerable.Range(0, Blocks).Select(Function(k) App.Run(Function()
+                                                                              Dim Main = App.Forms.Form1
+                                                                              Main.System_Filename = IO.Path.Combine(Folder, "cont" & Format(k, "_Ev000") & ".bin")
+                                                                              Main.Daten_laden_FromFile()
+                                                                              Return {Main.CurrentFileParametersFile.Data1.Take(1023).ToArray(), Main.CurrentFileParametersFile.Data2.Take(1023).ToArray()}
+                                                                          End Function)).ToList()
+        Dim Seen = App.Run(Function() New With {.SaveAll = App.Forms.Form1.SaveDataFullMemoryBlocksToolStripMenuItem.Enabled,
+                                                .Button = App.Forms.Form1.Button_Activate_Int_Trigger.Text})
+        Assert.InRange(Blocks, 2, 200)
+        Assert.Equal(Blocks, IO.Directory.GetFiles(Folder, "cont_Ev*.bin").Length)
+        Assert.Equal({3200US, 32000US}, Files(0)(0).Distinct().OrderBy(Function(v) v))
+        Assert.Equal({32768US, 65535US}, Files(0)(1).Distinct().OrderBy(Function(v) v))
+        ' Block k + 1 goes on 1024 samples after block k starts, 24 samples on in the light's 200.
+        For k As Integer = 0 To Blocks - 2
+            Assert.Equal(Files(k)(0).Skip(24), Files(k + 1)(0).Take(999))
+            Assert.Equal(Files(k)(1).Skip(24), Files(k + 1)(1).Take(999))
+        Next
+        Assert.True(Seen.SaveAll)
         Assert.Equal("Start Recording", Seen.Button)
     End Sub
 
