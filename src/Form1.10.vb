@@ -382,7 +382,9 @@ Partial Public Class Form1
                     Comm.WriteRegister(DevEPS, CUShort(50 + voltNumber - 1), CUShort(8192 + mVolt(cP1, voltNumber - 1)))
                     Threading.Thread.Sleep(50)
                     ' A change of sign against the previous step means the optimum was crossed, so
-                    ' this channel stops here. Reaching a clamp limit also stops it.
+                    ' this channel stops here. Reaching a clamp limit or a step of 0 (the optimum
+                    ' reached) also stops it.
+                    If deltavoltage = 0 Then stopvalue = True
                     If neg_x_max_anteil <> 0 Then
                         If Math.Sign(neg_x_max_anteil) <> Math.Sign(x_max_anteil) Then
                             stopvalue = True

@@ -190,7 +190,7 @@ Partial Public Class Form1
                                                             Format(Math.Abs(mJones(0, 1).Real), "0.0000") & " " &
                                                             PlusSign(mJones(0, 1).Imaginary) &
                                                             " " & Format(Math.Abs(mJones(0, 1).Imaginary), "0.0000i") _
-                                & vbCr _
+                                & vbLf _
                                 & SpaceSign(mJones(1, 0).Real) & Format(Math.Abs(mJones(1, 0).Real), "0.0000") & " " &
                                 PlusSign(mJones(1, 0).Imaginary) & " " &
                                 Format(Math.Abs(mJones(1, 0).Imaginary), "0.0000i") & "     " &
@@ -210,10 +210,10 @@ Partial Public Class Form1
 
                     ' M00 is the polarization-averaged transmission relative to the reference, so
                     ' a value of 0.5 reads as a mean loss of 3.010 dB.
-                    ResultForm.RichTextBox1.Text = "Mueller Matrix:" & vbCr & mDUTvsREF.ToMatrixString() & vbCr &
-                                                   "Mueller-Jones Matrix:" & vbCr & mMueller.ToMatrixString() & vbCr &
-                                                   "Jones Matrix:" & vbCr & m_Jones_String & vbCr & vbCr &
-                                                   "Mean Loss: " & Format(-10 * Math.Log10(mMueller(0, 0)), "0.000 dB") & vbCr &
+                    ResultForm.RichTextBox1.Text = "Mueller Matrix:" & vbLf & mDUTvsREF.ToMatrixString() & vbLf &
+                                                   "Mueller-Jones Matrix:" & vbLf & mMueller.ToMatrixString() & vbLf &
+                                                   "Jones Matrix:" & vbLf & m_Jones_String & vbLf & vbLf &
+                                                   "Mean Loss: " & Format(-10 * Math.Log10(mMueller(0, 0)), "0.000 dB") & vbLf &
                                                    "PDL:       " & Format(PDL_dB, "0.000 dB")
                     ResultForm.Show()
                 Else
@@ -299,7 +299,7 @@ Partial Public Class Form1
                                            "     " & SpaceSign(mJones(0, 1).Real) &
                                            Format(Math.Abs(mJones(0, 1).Real), "0.0000") & " " & PlusSign(mJones(0, 1).Imaginary) &
                                            " " & Format(Math.Abs(mJones(0, 1).Imaginary), "0.0000i") _
-                        & vbCr _
+                        & vbLf _
                         & SpaceSign(mJones(1, 0).Real) & Format(Math.Abs(mJones(1, 0).Real), "0.0000") & " " & PlusSign(mJones(1, 0).Imaginary) &
                                 " " & Format(Math.Abs(mJones(1, 0).Imaginary), "0.0000i") & "     " & SpaceSign(mJones(1, 1).Real) &
                                 Format(Math.Abs(mJones(1, 1).Real), "0.0000") & " " & PlusSign(mJones(1, 1).Imaginary) & " " &
@@ -310,10 +310,10 @@ Partial Public Class Form1
             Dim tmp_PDL As Double = 1 / 2 * Math.Log(m_reduced(0, 0) / m_reduced(3, 3))
             Dim PDL As Double = 10 * Math.Log10((Math.Cosh(tmp_PDL) + Math.Sinh(tmp_PDL)) / (Math.Cosh(tmp_PDL) - Math.Sinh(tmp_PDL)))
 
-            ResultForm.RichTextBox1.Text = "Mueller Matrix:" & vbCr & mDUTvsREF.ToMatrixString() & vbCr &
-                                           "Mueller-Jones Matrix:" & vbCr & mMueller.ToMatrixString() & vbCr &
-                                           "Jones Matrix:" & vbCr & m_Jones_String & vbCr & vbCr &
-                                           "Mean Loss: " & Format(-10 * Math.Log10(mMueller(0, 0)), "0.000 dB") & vbCr &
+            ResultForm.RichTextBox1.Text = "Mueller Matrix:" & vbLf & mDUTvsREF.ToMatrixString() & vbLf &
+                                           "Mueller-Jones Matrix:" & vbLf & mMueller.ToMatrixString() & vbLf &
+                                           "Jones Matrix:" & vbLf & m_Jones_String & vbLf & vbLf &
+                                           "Mean Loss: " & Format(-10 * Math.Log10(mMueller(0, 0)), "0.000 dB") & vbLf &
                                            "PDL:       " & Format(PDL, "0.000 dB")
             ResultForm.Show()
 

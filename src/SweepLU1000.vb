@@ -110,14 +110,14 @@ Public Class SweepLU1000
             Form1.Comm.ReadRegister(Form1.DevLU, 2, NoOfLasers)
 
             RichTextBox1.Text = EPS_Description
-            RichTextBox1.AppendText(vbCr & "Device Firmware Version: ")
+            RichTextBox1.AppendText(vbLf & "Device Firmware Version: ")
             ' The firmware word holds four BCD digits, one per nibble, most significant first.
             ' Example: &H1234 shows as 1.2.3.4.
             RichTextBox1.AppendText(CStr(FirmwareBCD >> 12) & ".")
             RichTextBox1.AppendText(CStr((FirmwareBCD >> 8) Mod 16) & ".")
             RichTextBox1.AppendText(CStr((FirmwareBCD >> 4) Mod 16) & ".")
             RichTextBox1.AppendText(CStr(FirmwareBCD Mod 16))
-            RichTextBox1.AppendText(vbCr & NoOfLasers & " Laser(s) installed.")
+            RichTextBox1.AppendText(vbLf & NoOfLasers & " Laser(s) installed.")
 
             'Get L1 min. and max. wavelength
             Form1.Comm.ReadRegister(Form1.DevLU, 210, Dummy1)
@@ -126,18 +126,18 @@ Public Class SweepLU1000
             ' second. Example: 191 and 3500 give 191.35 THz. "/" is floating division, so the
             ' fraction is kept.
             L1MinFrequency = Dummy1 + Dummy2 / 10000
-            RichTextBox1.AppendText(vbCr & "Min. Frequency: " & Format(L1MinFrequency, "000.00 THz"))
+            RichTextBox1.AppendText(vbLf & "Min. Frequency: " & Format(L1MinFrequency, "000.00 THz"))
             Form1.Comm.ReadRegister(Form1.DevLU, 212, Dummy1)
             Form1.Comm.ReadRegister(Form1.DevLU, 213, Dummy2)
             L1MaxFrequency = Dummy1 + Dummy2 / 10000
-            RichTextBox1.AppendText(vbCr & "Max. Frequency: " & Format(L1MaxFrequency, "000.00 THz"))
+            RichTextBox1.AppendText(vbLf & "Max. Frequency: " & Format(L1MaxFrequency, "000.00 THz"))
             'Get grid spacing
             Form1.Comm.ReadRegister(Form1.DevLU, 180, L1CurrentGridSpacing)
             ' The register counts 0.1 GHz units, so 500 shows as 50.00 GHz.
-            RichTextBox1.AppendText(vbCr & "Grid Spacing: " & Format(L1CurrentGridSpacing / 10, "000.00 GHz"))
+            RichTextBox1.AppendText(vbLf & "Grid Spacing: " & Format(L1CurrentGridSpacing / 10, "000.00 GHz"))
             'Calculate and display max. channel numbers
             L1MaxChannels = Math.Floor(((L1MaxFrequency - L1MinFrequency) * 10000) / L1CurrentGridSpacing) + 1
-            RichTextBox1.AppendText(vbCr & "Max. Channel Nr.: " & L1MaxChannels)
+            RichTextBox1.AppendText(vbLf & "Max. Channel Nr.: " & L1MaxChannels)
             'set sweep channel values
             NumericUpDownFirstChannel.Value = 1
             ' NumericUpDown rejects a Value outside Minimum..Maximum, so each Value and Maximum
