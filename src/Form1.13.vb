@@ -44,9 +44,9 @@ Partial Public Class Form1
                         Try
                             IO.Directory.CreateDirectory(System_Filename_Path + "\" + System_Filename_File + "000")
                         Catch ex As Exception
-                            ' A failed directory creation is only reported; the base path below is
-                            ' still set into that folder.
+                            ' A failed directory creation is reported and saving does not start.
                             MsgBox(ex.ToString)
+                            Exit Sub
                         End Try
                     End If
                     System_Filename_Rumpf = System_Filename_Path + "\" + System_Filename_File + "000\" + System_Filename_File

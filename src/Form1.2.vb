@@ -316,13 +316,15 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub Daten_laden_FromFile()
 
+        Dim Datei As System.IO.FileStream = Nothing
         Try
-            Dim Datei As New System.IO.FileStream(System_Filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            Datei = New System.IO.FileStream(System_Filename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim BR As New System.IO.BinaryReader(Datei)
             CurrentFileParametersFile = read_header(BR)
             Datei.Close()
             BR.Close()
         Catch ex As Exception
+            If Datei IsNot Nothing Then Datei.Close()
             MsgBox(ex.ToString)
             Exit Sub
         End Try
@@ -346,50 +348,56 @@ Partial Public Class Form1
 
         TempIntAbsIndex = 0
 
-        If CurrentFileParametersFile.IsBinary = True Then
-            MeinReader.BaseStream.Position = CurrentFileParametersFile.Headerlength
-            TempInt = 0
-            ' Only complete 8-byte records are read, each holding four 16-bit values, so a
-            ' trailing partial record is ignored.
-            Do While MeinReader.BaseStream.Position <= (MeinReader.BaseStream.Length - 8)
-                ' Values are little-endian: bytes &H34, &H12 give &H1234 = 4660.
-                TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
-                CurrentFileParametersFile.Data1(TempIntAbsIndex) = TempInt
-                TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
-                CurrentFileParametersFile.Data2(TempIntAbsIndex) = TempInt
-                TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
-                CurrentFileParametersFile.Data3(TempIntAbsIndex) = TempInt
-                TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
-                CurrentFileParametersFile.Data4(TempIntAbsIndex) = TempInt
-                TempIntAbsIndex += 1
-            Loop
-        Else
-            Dim tmpArray() As String
-            For Each tmpline As String In System.IO.File.ReadAllLines(System_Filename)
-                ' Lines starting with # are treated as comments and do not use an index.
-                If tmpline.StartsWith("#") Then
-                    Continue For
-                End If
-                tmpArray = Split(tmpline, ",")
-                If tmpArray.Length >= 4 Then
-                    If IsNumeric(tmpArray(0)) Then
-                        CurrentFileParametersFile.Data1(TempIntAbsIndex) = CInt(tmpArray(0))
+        ' A file with more samples than its header's exponent allows, or a value that does not
+        ' fit, is reported; what was read until then is kept.
+        Try
+            If CurrentFileParametersFile.IsBinary = True Then
+                MeinReader.BaseStream.Position = CurrentFileParametersFile.Headerlength
+                TempInt = 0
+                ' Only complete 8-byte records are read, each holding four 16-bit values, so a
+                ' trailing partial record is ignored.
+                Do While MeinReader.BaseStream.Position <= (MeinReader.BaseStream.Length - 8)
+                    ' Values are little-endian: bytes &H34, &H12 give &H1234 = 4660.
+                    TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
+                    CurrentFileParametersFile.Data1(TempIntAbsIndex) = TempInt
+                    TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
+                    CurrentFileParametersFile.Data2(TempIntAbsIndex) = TempInt
+                    TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
+                    CurrentFileParametersFile.Data3(TempIntAbsIndex) = TempInt
+                    TempInt = MeinReader.ReadByte + MeinReader.ReadByte * 256
+                    CurrentFileParametersFile.Data4(TempIntAbsIndex) = TempInt
+                    TempIntAbsIndex += 1
+                Loop
+            Else
+                Dim tmpArray() As String
+                For Each tmpline As String In System.IO.File.ReadAllLines(System_Filename)
+                    ' Lines starting with # are treated as comments and do not use an index.
+                    If tmpline.StartsWith("#") Then
+                        Continue For
                     End If
-                    If IsNumeric(tmpArray(1)) Then
-                        CurrentFileParametersFile.Data2(TempIntAbsIndex) = CInt(tmpArray(1))
+                    tmpArray = Split(tmpline, ",")
+                    If tmpArray.Length >= 4 Then
+                        If IsNumeric(tmpArray(0)) Then
+                            CurrentFileParametersFile.Data1(TempIntAbsIndex) = CInt(tmpArray(0))
+                        End If
+                        If IsNumeric(tmpArray(1)) Then
+                            CurrentFileParametersFile.Data2(TempIntAbsIndex) = CInt(tmpArray(1))
+                        End If
+                        If IsNumeric(tmpArray(2)) Then
+                            CurrentFileParametersFile.Data3(TempIntAbsIndex) = CInt(tmpArray(2))
+                        End If
+                        If IsNumeric(tmpArray(3)) Then
+                            CurrentFileParametersFile.Data4(TempIntAbsIndex) = CInt(tmpArray(3))
+                        End If
                     End If
-                    If IsNumeric(tmpArray(2)) Then
-                        CurrentFileParametersFile.Data3(TempIntAbsIndex) = CInt(tmpArray(2))
-                    End If
-                    If IsNumeric(tmpArray(3)) Then
-                        CurrentFileParametersFile.Data4(TempIntAbsIndex) = CInt(tmpArray(3))
-                    End If
-                End If
-                ' Every other line advances the index, even with fewer than four fields or
-                ' non-numeric fields, leaving zeros in those slots.
-                TempIntAbsIndex += 1
-            Next
-        End If
+                    ' Every other line advances the index, even with fewer than four fields or
+                    ' non-numeric fields, leaving zeros in those slots.
+                    TempIntAbsIndex += 1
+                Next
+            End If
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
         ' DataMaxIndex is the last filled index; a file with no data gives -1.
         CurrentFileParametersFile.DataMaxIndex = TempIntAbsIndex - 1
         meinStream.Close()

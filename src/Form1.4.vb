@@ -18,6 +18,8 @@ Partial Public Class Form1
         ' Device work is skipped while a register transfer, a Mueller measurement or an earlier
         ' update is running. The sphere section further down sits outside this test and still runs
         ' on such ticks.
+        ' A tick that runs inside a message box of an earlier tick leaves that tick's flag alone.
+        Dim OwnsUpdate As Boolean = Not UpdateActive
         If (DevPM.IsConnectedByUSB Or DevPM.IsConnectedByLAN) And RegTransferActive = False And UpdateActive = False And MeasMuellerActive = False Then
             UpdateActive = True
             UpdateTimer.Stop()
@@ -865,7 +867,7 @@ Partial Public Class Form1
                 BitmapPoincEvent = SphereFr.output
                 Dim BitmapRect As New Rectangle(0, 0, BitmapPoincEvent.Width, BitmapPoincEvent.Height)
                 Dim procData As System.Drawing.Imaging.BitmapData
-                procData = BitmapPoincEvent.LockBits(BitmapRect, System.Drawing.Imaging.ImageLockMode.WriteOnly, BitmapPoincEvent.PixelFormat)
+                procData = BitmapPoincEvent.LockBits(BitmapRect, System.Drawing.Imaging.ImageLockMode.ReadWrite, BitmapPoincEvent.PixelFormat)
                 Dim proxPtr As IntPtr = procData.Scan0
                 Dim imageSizeInByte As Integer = Math.Abs(procData.Stride) * BitmapPoincEvent.Height
                 Dim imageBytesChannelData(imageSizeInByte - 1) As Byte
@@ -1030,9 +1032,8 @@ Partial Public Class Form1
 
                         ' Steps one pixel at a time along the longer axis from P0 to P1, rounding
                         ' the other coordinate. Each step paints three opaque grey pixels across
-                        ' the line. A segment that is exactly horizontal or vertical draws
-                        ' nothing.
-                        While err = 0 And Vpx <> 0 And Vpy <> 0
+                        ' the line. A segment of zero length draws nothing.
+                        While err = 0 And (Vpx <> 0 Or Vpy <> 0)
 
                             If Math.Abs(Vpx) > Math.Abs(Vpy) Then
                                 If inc = P1V.X Then
@@ -1116,9 +1117,9 @@ Partial Public Class Form1
 
         End If
 
-        ' Runs on every tick, so the flag is cleared and the timer restarts even when the device
-        ' block was skipped.
-        UpdateActive = False
+        ' Runs on every tick, so the timer restarts even when the device block was skipped; the
+        ' flag is cleared by the tick that found it clear.
+        If OwnsUpdate Then UpdateActive = False
 
         UpdateTimer.Start()
 

@@ -214,7 +214,7 @@ Start_Found5:
             'Start Point Nummer 6 
 
             'start to Stop Point
-            For XX As Integer = EndPoint1.X To EndPoint2.X Step -1
+            For XX As Integer = EndPoint1.X To StartPoint2.X Step -1
                 For YY_Add As Integer = 0 To EndPoint1.Y - StartPoint2.Y
                     Dim XX_Rot As Integer = XX - YY_Add
                     Dim YY_Rot As Integer = StartPoint2.Y + YY_Add

@@ -177,7 +177,7 @@ Partial Public Class Form1
         ' reads either form. Spaces are removed before splitting on ';'.
         Splitstring = Split(Replace(Replace(Replace(Me.ComboBox_Reference_SOP.Text, ",", DecimalSep), ".", DecimalSep), " ", ""), ";")
         Dim SOP(0 To 2) As Single
-        If (Splitstring.Length <> 3) Then
+        If (Splitstring.Length <> 3) OrElse Not Splitstring.All(Function(Part) Single.TryParse(Part, New Single)) Then
             MsgBox("Please insert SOP in Format '0.00; 0.00; 0.00' or select from list.")
             Exit Sub
         End If
@@ -388,15 +388,15 @@ Partial Public Class Form1
                     TimestampStart = Date.UtcNow
                 End If
                 My.Settings.LastTriggerTimeStamp = TimestampStart.Ticks
+                GUI_SDRAM_IsActive = True
+
+                Oscilloscope.GroupBoxScopeControls1.Enabled = False
+                Oscilloscope.GroupBoxScopeControls2.Enabled = False
+
+                PM_CurBlock = 0
+                PM_CurBlock_True = 0
+                PM_CurBlock_Rounds = 0
             End If
-            GUI_SDRAM_IsActive = True
-
-            Oscilloscope.GroupBoxScopeControls1.Enabled = False
-            Oscilloscope.GroupBoxScopeControls2.Enabled = False
-
-            PM_CurBlock = 0
-            PM_CurBlock_True = 0
-            PM_CurBlock_Rounds = 0
 
         End If
         My.Settings.Save()

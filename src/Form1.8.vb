@@ -91,9 +91,10 @@ Partial Public Class Form1
     Private Sub ToolStripPowerReferenceChanged() Handles ToolStripPowerReference.TextChanged
         ' While disconnected, input is neither checked nor saved.
         If DevPM.IsConnectedByLAN Or DevPM.IsConnectedByUSB Then
-            If IsNumeric(ToolStripPowerReference.Text) Then
+            If IsNumeric(ToolStripPowerReference.Text) AndAlso CDbl(ToolStripPowerReference.Text) >= 0 AndAlso CDbl(ToolStripPowerReference.Text) < Integer.MaxValue Then
                 ' Values above 65535 are capped for the register but saved uncapped in the
-                ' settings. CInt rounds fractional text and throws beyond the Int32 range.
+                ' settings. CInt rounds fractional text; negative text or text beyond the Int32
+                ' range counts as not numeric.
                 Comm.WriteRegister(DevPM, RegExtPowRef, Math.Min(65535.0, CInt(ToolStripPowerReference.Text))) 'Maximum force input
                 My.Settings.PowerReference = CInt(ToolStripPowerReference.Text)
                 My.Settings.Save()
@@ -141,12 +142,13 @@ Partial Public Class Form1
                     ' block, even a cancelled one.
                     UpdateTimer.Stop()
                     Daten_laden_ts(i_loop)
-                    ' A cancelled block is not saved, but the loop goes on with the next block.
+                    ' A cancelled block is not saved, and the blocks after it are not loaded.
                     If Not CancelTransfer Then
                         Call FileIO.SaveData(CurrentMemoryParameters)
                         Label_CurFile.Text = Format(i_loop + 1, "000") & " Files saved."
                     End If
                     UpdateTimer.Start()
+                    If CancelTransfer Then Exit For
                 Next i_loop
                 ProgressFormX.Text = "Please wait  while loading data ..."
             End If
@@ -212,9 +214,11 @@ Partial Public Class Form1
                 MyFileStream.Close()
                 MyBinaryWriter.Close()
             Catch ex As Exception 'Fehler
-                ' The error is only appended to AboutString, up to about 20000 characters, and no
-                ' message is shown.
+                ' The error is shown and also appended to AboutString, up to about 20000
+                ' characters.
+                If MyFileStream IsNot Nothing Then MyFileStream.Close()
                 If AboutString.Length < 20000 Then AboutString = AboutString & vbCr & ex.ToString & vbCr 'Buffer
+                MsgBox("The file could not be written:" & ex.Message)
             End Try
         End If
 
@@ -251,6 +255,7 @@ Partial Public Class Form1
                 Loop Until Line Is Nothing Or i > 16
                 sr.Close()
             Catch Except As Exception
+                If sr IsNot Nothing Then sr.Close()
                 MsgBox("The file could not be read:" & Except.Message)
             End Try
         End If
@@ -403,7 +408,10 @@ Partial Public Class Form1
                 LogString = LogString & "EPS_Description = " & EPS_Description & vbCr
 
                 DevEPS.DevDescr = EPS_Description
-                Comm.USB_Connect(DevEPS)
+                If Comm.USB_Connect(DevEPS) <> 1 Then
+                    MsgBox("Usb Connection failed." & vbCr & "Log:" & vbCr & USBLogString)
+                    Exit Sub
+                End If
                 Comm.ReadRegister(DevEPS, &H54, EPS_DriverVersion) 'EPS driver version:
                 ' Drivers from &H1100 on get EPSSpeedTable = True.
                 If EPS_DriverVersion >= &H1100 Then

@@ -276,10 +276,12 @@ Public Class Oscilloscope
                 End If
             Next
 
-            ' The loop never fills the last point, so it repeats the previous speed.
-            ArraySpeed(IndexStop) = ArraySpeed(IndexStop - IndexDelta)
+            ' The loop never fills the last grid point, so it repeats the previous speed.
+            Dim IndexLast As Integer = IndexStart + ((IndexStop - IndexStart) \ IndexDelta) * IndexDelta
+            ArraySpeed(IndexLast) = ArraySpeed(IndexLast - IndexDelta)
             For n As Int32 = IndexStart To IndexStop Step IndexDelta
-                ArrayPowerDOP(n) = -ArraySpeed(n) / DataMaxSpeed
+                ' A constant SOP has no speed at all; its curve stays at the bottom.
+                If DataMaxSpeed > 0 Then ArrayPowerDOP(n) = -ArraySpeed(n) / DataMaxSpeed
             Next
 
             If DataMaxSpeed > 10000 Then
@@ -480,7 +482,11 @@ Public Class Oscilloscope
     End Sub
 
     Private Sub Button_Load_Data_Click(sender As Object, e As EventArgs) Handles Button_Load_Data.Click
+        ' The file radio's own handler would open a second dialog and load the file once more.
+        RemoveHandler RadioButtonFile.CheckedChanged, AddressOf RadioButtonFile_CheckedChanged
         SelectFile()
+        AddHandler RadioButtonFile.CheckedChanged, AddressOf RadioButtonFile_CheckedChanged
+        If RadioButtonFile.Checked Then NumericUpDown_MemoryBlock.Enabled = False
         Data_Reload()
     End Sub
 

@@ -390,6 +390,7 @@ Public Class PM_Comm
                 Sleep(1)
             End While
 
+            BytesRead = 0
             If (Dev.DevSocket.Available > 0) Then
                 BytesRead = Dev.DevSocket.Receive(BufferArr)
                 RetInt = 1
@@ -398,6 +399,8 @@ Public Class PM_Comm
             Array.Copy(BufferArr, 0, Res, MessagesSent, BytesRead) 'Copy raw data to result array
             MessagesSent = MessagesSent + BytesRead
         End While
+        ' Data that did not all arrive within the wait budget is a failed read.
+        If MessagesSent < PacketsinthisSequence * 8 Then RetInt = -1
 
         Dim ende As Date = Now
         Dim ElapsedTime As TimeSpan = TimeSpan.FromTicks(ende.Ticks - starttime.Ticks)
@@ -436,12 +439,12 @@ Public Class PM_Comm
                 'Write lower part of start address
                 j = 0
                 AddrLow = StartAddr Mod 2 ^ 16
-                ' Each address register is written and read back until the value matches, with no
-                ' upper bound, so a device that never echoes the value keeps this loop running.
+                ' Each address register is written and read back until the value matches, or
+                ' until the read back fails.
                 Do
                     RetInt = WriteRegister(Dev, &H269, AddrLow)
                     RetInt = ReadRegister(Dev, &H269, j)
-                Loop Until j = AddrLow
+                Loop Until j = AddrLow Or RetInt <> FT_OK
 
                 'Write upper part of start address
                 j = 0
@@ -449,14 +452,14 @@ Public Class PM_Comm
                 Do
                     RetInt = WriteRegister(Dev, &H26A, AddrHigh)
                     RetInt = ReadRegister(Dev, &H26A, j)
-                Loop Until j = AddrHigh
+                Loop Until j = AddrHigh Or RetInt <> FT_OK
 
                 'Write number of Registers to read
                 j = 0
                 Do
                     RetInt = WriteRegister(Dev, &H26B, AllBytesRead)
                     RetInt = ReadRegister(Dev, &H26B, j)
-                Loop Until j = AllBytesRead
+                Loop Until j = AllBytesRead Or RetInt <> FT_OK
 
                 'Start transfer
                 RetInt = WriteRegister(Dev, &H268, &H997D)
@@ -505,19 +508,18 @@ Public Class PM_Comm
                            "Please ensure that the device is connected and powered." & vbCr &
                            "Press OK to resume.")
                 End If
-                ' Past 50 failures the reconnect resets RetInt to 0, so the call ends after the
-                ' reconnect and returns 0 instead of attempting the transfer again.
+                ' Past 50 failures each retry reconnects first; a device that is gone ends the
+                ' retries.
                 If BytesWritten > 50 Then
                     USB_Disconnect(Dev)
                     Call Sleep(100)
                     USB_Connect(Dev)
                     Call Sleep(200)
-                    RetInt = 0
                 End If
                 System.Windows.Forms.Application.DoEvents()
             End If
 
-        Loop While RetInt <> 0
+        Loop While RetInt <> 0 And Dev.IsConnectedByUSB
         Return RetInt
     End Function
 
@@ -848,8 +850,8 @@ Public Class PM_Comm
     End Sub
 
     ''' <summary>
-    ''' The device is marked connected and 1 is returned whatever FT_Connect reports. USBLogString
-    ''' records which setup step failed.
+    ''' The device is marked connected and 1 is returned only when FT_Connect reports FT_OK; else 0
+    ''' is returned. USBLogString records which setup step failed.
     ''' </summary>
     Public Function USB_Connect(ByRef Dev As DeviceParams)
         USB_Connect = 0
@@ -857,7 +859,7 @@ Public Class PM_Comm
         ' as the start of its log.
         Form1.LogString = "USB_Connect called at " & System.DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss") & vbCr
         Form1.LogString = Form1.LogString & "USB_Description = " & Dev.DevDescr & vbCr
-        FT_Connect(Dev.DevHandle, Dev.DevDescr)
+        If FT_Connect(Dev.DevHandle, Dev.DevDescr) <> FT_OK Then Exit Function
         Dev.IsConnectedByUSB = True
         If Dev.DevDescr.StartsWith("PM") Then
             Form1.Label_Connected.Text = "Connected"
@@ -880,8 +882,8 @@ Public Class PM_Comm
     End Function
 
     ''' <summary>
-    ''' Each setup step runs only if the previous one returned FT_OK. The first failure is logged
-    ''' and all later steps are skipped.
+    ''' Each setup step runs only if the previous one returned FT_OK. The first failure is logged,
+    ''' all later steps are skipped and its status is returned.
     ''' </summary>
     Public Function FT_Connect(ByRef USB_Handle As Integer, ByRef FT_Description As String)
         Dim RetInt As Integer = -2
@@ -951,6 +953,7 @@ Public Class PM_Comm
                 End If
             End If
         End If
+        Return RetInt
     End Function
 
     ''' <summary>
@@ -1204,6 +1207,7 @@ Public Class PM_Comm
                 'fail with message box: LAN Fail
                 Form1.AddToLogFile(Form1.LOGFILE_FULLPATHNAME, "Connection failed." & vbCr)
                 MsgBox("TCP Connection to " & IP_Address & " failed.")
+                Local_RM_Connection.Close()
             Else
 
 
@@ -1236,6 +1240,7 @@ Public Class PM_Comm
                 RetInt = ReadRegisterLAN_RAW(Local_RM_Connection, sRequest, sRegister)
                 If RetInt < 32 Then
                     MsgBox("Cannot read from Device: " & RetInt)
+                    Local_RM_Connection.Close()
                     Exit Function
                 Else
                     Dim sLocalString As New ASCIIEncoding
@@ -1266,14 +1271,16 @@ Public Class PM_Comm
                             Form1.ToolsToolStripMenuItem.Enabled = True
                             Form1.ButtonLanConnect.Enabled = False
                             ' The socket is stored and IsConnectedByLAN is set only after the name
-                            ' and serial reads succeed. Every failure path returns 0.
+                            ' and serial reads succeed. Every failure path closes it and returns 0.
                             Dev.DevSocket = Local_RM_Connection
                             Dev.IsConnectedByLAN = True
                             Return 1
                         End If
+                        Local_RM_Connection.Close()
 
                     Else
                         MsgBox("Device is not a PM1000: " & RetStr)
+                        Local_RM_Connection.Close()
                         Exit Function
                     End If
 

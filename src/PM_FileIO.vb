@@ -104,41 +104,43 @@ Public Class PM_FileIO
         Dim sw As System.IO.BinaryWriter
         sw = New System.IO.BinaryWriter(fs)
 
-        Write_Header(sw, fp)
+        ' The file is closed even when writing fails.
+        Try
+            Write_Header(sw, fp)
 
-        For i = 0 To ((2 ^ fp.MemoryExponent) - 2)
-            ' On cancel the file is still closed and keeps the samples written so far.
-            If (Form1.CancelTransfer = True) Then Exit For
-            ' Report progress
-            If (i Mod (2 ^ 14) = 0) Then
-                Form1.ProgressBarFile.PerformStep()
-                ' Lets the progress bar repaint and a cancel click set CancelTransfer.
-                System.Windows.Forms.Application.DoEvents()
-            End If
+            For i = 0 To ((2 ^ fp.MemoryExponent) - 2)
+                ' On cancel the file is still closed and keeps the samples written so far.
+                If (Form1.CancelTransfer = True) Then Exit For
+                ' Report progress
+                If (i Mod (2 ^ 14) = 0) Then
+                    Form1.ProgressBarFile.PerformStep()
+                    ' Lets the progress bar repaint and a cancel click set CancelTransfer.
+                    System.Windows.Forms.Application.DoEvents()
+                End If
 
-            If (fp.IsBinary = True) Then
-                sw.Write(fp.Data1(i))
-                sw.Write(fp.Data2(i))
-                sw.Write(fp.Data3(i))
-                sw.Write(fp.Data4(i))
-            Else
-                ' Text rows hold four unsigned integers separated by a comma and three spaces, and
-                ' end in CR only.
-                examplestring = CStr(CUInt(fp.Data1(i))) & ",   " &
-                                    CStr(CUInt(fp.Data2(i))) & ",   " &
-                                    CStr(CUInt(fp.Data3(i))) & ",   " &
-                                    CStr(CUInt(fp.Data4(i))) & vbCr
+                If (fp.IsBinary = True) Then
+                    sw.Write(fp.Data1(i))
+                    sw.Write(fp.Data2(i))
+                    sw.Write(fp.Data3(i))
+                    sw.Write(fp.Data4(i))
+                Else
+                    ' Text rows hold four unsigned integers separated by a comma and three spaces, and
+                    ' end in CR only.
+                    examplestring = CStr(CUInt(fp.Data1(i))) & ",   " &
+                                        CStr(CUInt(fp.Data2(i))) & ",   " &
+                                        CStr(CUInt(fp.Data3(i))) & ",   " &
+                                        CStr(CUInt(fp.Data4(i))) & vbCr
 
-                For s = 0 To examplestring.Length - 1
-                    sw.Write(examplestring.Chars(s))
-                Next
-            End If
+                    For s = 0 To examplestring.Length - 1
+                        sw.Write(examplestring.Chars(s))
+                    Next
+                End If
 
-        Next
-
-
-        fs.Close()
-        sw.Close()
+            Next
+        Finally
+            fs.Close()
+            sw.Close()
+        End Try
 
     End Sub
 

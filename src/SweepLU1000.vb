@@ -84,7 +84,10 @@ Public Class SweepLU1000
             Form1.LogString = Form1.LogString & "EPS_Description = " & EPS_Description & vbCr
 
             Form1.DevLU.DevDescr = EPS_Description
-            Form1.Comm.USB_Connect(Form1.DevLU)
+            If Form1.Comm.USB_Connect(Form1.DevLU) <> 1 Then
+                MsgBox("Usb Connection failed." & vbCr & "Log:" & vbCr & Form1.USBLogString)
+                Exit Sub
+            End If
 
             ' Wait until device has started
             Form1.Comm.ReadRegister(Form1.DevLU, 1, DummyLU)
@@ -140,11 +143,11 @@ Public Class SweepLU1000
             RichTextBox1.AppendText(vbLf & "Max. Channel Nr.: " & L1MaxChannels)
             'set sweep channel values
             NumericUpDownFirstChannel.Value = 1
-            ' NumericUpDown rejects a Value outside Minimum..Maximum, so each Value and Maximum
-            ' pair must stay valid in the order it is assigned.
+            ' NumericUpDown rejects a Value outside Minimum..Maximum, so each Maximum is set
+            ' before the Value that may exceed the old one.
             NumericUpDownFirstChannel.Maximum = L1MaxChannels
-            NumericUpDownLastChannel.Value = L1MaxChannels
             NumericUpDownLastChannel.Maximum = L1MaxChannels
+            NumericUpDownLastChannel.Value = L1MaxChannels
             NumericUpDownChannelStep.Value = 1
             NumericUpDownPauseTime.Value = 10
             GroupBoxSweepSettings.Enabled = True
@@ -202,9 +205,10 @@ Public Class SweepLU1000
             ' CHG 20200202 - allow for cancel button to cancel sweep
             Form1.CancelTransfer = False
 
+            Dim fs As System.IO.FileStream = Nothing
             Try
                 ' Create a file to write to.
-                Dim fs As New System.IO.FileStream(System_Filename, System.IO.FileMode.Create)
+                fs = New System.IO.FileStream(System_Filename, System.IO.FileMode.Create)
                 Dim w As New System.IO.BinaryWriter(fs)
 
                 Dim wroteString As String
@@ -364,6 +368,8 @@ Public Class SweepLU1000
                 Form1.UpdateSwitches()
 
             Catch Ex As Exception
+                ProgressFormX.Hide()
+                If fs IsNot Nothing Then fs.Close()
                 MsgBox(Ex.ToString)
             End Try
             ' Runs after both success and a caught exception, so the forms are never left

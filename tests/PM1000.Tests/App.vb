@@ -207,6 +207,20 @@ Friend NotInheritable Class App
                       End Sub)
     End Sub
 
+    ''' <summary>Saves 1024 samples of one SOP (raw words) at 1000 µW through the program's own SaveData, on the UI thread.</summary>
+    Public Shared Sub SaveSteadyFile(ByVal Name As String, ByVal S1 As UShort, ByVal S2 As UShort, ByVal S3 As UShort)
+        Dim Samples As New FileParams()
+        For i As Integer = 0 To 1023
+            Samples.Data1(i) = 1000
+            Samples.Data2(i) = S1
+            Samples.Data3(i) = S2
+            Samples.Data4(i) = S3
+        Next
+        Forms.Form1.System_Filename = Name
+        Forms.Form1.CancelTransfer = False
+        Forms.Form1.FileIO.SaveData(Samples)
+    End Sub
+
     Public Shared ReadOnly Property Forms As PM1000.My.MyProject.MyForms
         Get
             Return PM1000.My.MyProject.Forms

@@ -111,5 +111,17 @@ Public Class ConnectTests
         Assert.Equal(Seen.Tiles(1), Seen.Tiles(0))
         Assert.Equal("Disconnected", Seen.AfterDisconnect)
         Assert.False(Seen.UsbAfter)
+        ' The PM unplugged after it was listed: its open fails.
+        App.TakeMessages()
+        App.Device.Stop()
+        Dim Unplugged = App.Run(Function()
+                                    Dim Main = App.Forms.Form1
+                                    Main.ComPortBox1.SelectedItem = "PM1000 STANDIN"
+                                    Return New With {.Status = Main.Label_Connected.Text, .Usb = Main.DevPM.IsConnectedByUSB}
+                                End Function)
+        App.Device.Start(5025, 15026)
+        Assert.Equal("Disconnected", Unplugged.Status)
+        Assert.False(Unplugged.Usb)
+        Assert.Contains(App.TakeMessages(), Function(m) m.StartsWith("Usb Connection failed."))
     End Sub
 End Class

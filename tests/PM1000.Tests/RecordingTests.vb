@@ -130,10 +130,15 @@ Public Class RecordingTests
     Public Sub EventRecordingWithoutATriggerSourceWarns()
         Prepare(10, True, False, False)
         App.TakeMessages()
-        App.Run(Sub() App.Handle(App.Forms.Form1, "Button_Activate_Int_Trigger_Click"))
+        Dim Started = App.Run(Function()
+                                  App.Handle(App.Forms.Form1, "Button_Activate_Int_Trigger_Click")
+                                  Return New With {.Active = App.Forms.Form1.GUI_SDRAM_IsActive, .Scope = App.Forms.Oscilloscope.GroupBoxScopeControls1.Enabled}
+                              End Function)
         App.Pump(300)
         Assert.Contains("Warning: For event recording at least one trigger source must be selected in the 'Triggering/Gating' tab.", App.TakeMessages())
         Assert.False(App.Device.Pm.Read(584) = 1)
+        Assert.False(Started.Active)
+        Assert.True(Started.Scope)
     End Sub
 
     <Fact>
@@ -199,9 +204,11 @@ Public Class RecordingTests
         App.Run(Sub() App.Handle(App.Forms.Form1, "Button_Activate_Int_Trigger_Click"))
         App.WaitUntil(Function() Not App.Forms.Form1.GUI_SDRAM_IsActive)
         Dim Saved As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bin")
+        Dim Steady As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bin")
         App.FileAnswers.Enqueue(Saved)
         App.FileAnswers.Enqueue(Saved)
-        App.FileAnswers.Enqueue(Saved)
+        ' A second dialog after Load Data would take this answer.
+        App.FileAnswers.Enqueue(Steady)
         Dim Seen = App.Run(Function()
                                Dim Scope = App.Forms.Oscilloscope, Main = App.Forms.Form1
                                Scope.NumericUpDown_MemoryBlock.Value = 2
@@ -219,13 +226,19 @@ Public Class RecordingTests
                                App.Handle(Scope, "Button_Save_Data_Grid_Click")
                                Dim SavedLabel As String = Main.Label_CurFile.Text
                                App.Handle(Scope, "Button_Load_Data_Click")
-                               Dim FromFile = Scope.LocalDataParameters Is Main.CurrentFileParametersFile AndAlso
+                               Dim FromFile = Scope.LocalDataParameters Is Main.CurrentFileParametersFile AndAlso App.FileAnswers.Count = 1 AndAlso
                                               Main.CurrentFileParametersFile.Data2.Take(1023).SequenceEqual(Main.CurrentMemoryParameters.Data2.Take(1023))
+                               ' A steady SOP has no speed: the speed curve of such a file.
+                               App.SaveSteadyFile(Steady, 65535, 32768, 32768)
+                               App.Handle(Scope, "Button_Load_Data_Click")
+                               Scope.ComboBoxBlackCurve.SelectedIndex = 1
+                               Dim StillCurve As String = Scope.LabelPower.Text
+                               Scope.ComboBoxBlackCurve.SelectedIndex = 0
                                App.Handle(Scope, "ButtonZoomFit_Click")
                                Dim Fit = {Scope.MemoryZoomLevel, Scope.MemoryDataCenter}
                                Scope.RadioButtonMemory.Checked = True
                                Scope.Close()
-                               Return New With {Block, ZoomedIn, Shifted, ZoomedOut, Curve, SavedLabel, FromFile, Fit}
+                               Return New With {Block, ZoomedIn, Shifted, ZoomedOut, Curve, SavedLabel, FromFile, Fit, StillCurve}
                            End Function)
         Assert.Equal({65535US, 32768US}, Seen.Block)
         Assert.Equal(16, Seen.ZoomedIn)
@@ -235,6 +248,7 @@ Public Class RecordingTests
         Assert.Equal("001 Files saved.", Seen.SavedLabel)
         Assert.True(Seen.FromFile)
         Assert.Equal({15, 512}, Seen.Fit)
+        Assert.Equal("Speed / 0.00 rad/s", Seen.StillCurve.Replace(",", "."))
     End Sub
 
     <Fact>

@@ -127,6 +127,8 @@ Public Class SettingsTests
                     Dim Main = App.Forms.Form1
                     Main.ComboBox_Reference_SOP.Text = "1;2"
                     App.Handle(Main, "Button_Set_Reference_SOP_Click")
+                    Main.ComboBox_Reference_SOP.Text = "1;;0"
+                    App.Handle(Main, "Button_Set_Reference_SOP_Click")
                     App.Handle(Main, "Button_Set_Current_SOP_Click")
                     Main.RadioButton_External_Reference.Checked = True
                     Main.NumBox_PowThreshold.Value = 300
@@ -140,7 +142,7 @@ Public Class SettingsTests
         Assert.Equal({32768, 65535, 32768}, Sop.Reference)
         ' |S3 - S2|/2 = 0.707 of full scale.
         Assert.Equal("70.7 %", Sop.Bar.Replace(",", "."))
-        Assert.Contains("Please insert SOP in Format '0.00; 0.00; 0.00' or select from list.", App.TakeMessages())
+        Assert.Equal(2, App.TakeMessages().Where(Function(m) m = "Please insert SOP in Format '0.00; 0.00; 0.00' or select from list.").Count())
         Assert.Equal({32768, 32768, 65535}, {Reg(599), Reg(600), Reg(601)})
         Assert.Equal({300, 750}, {Reg(596), Reg(597)})
         Assert.Equal(32768 + CInt(1024 * 10 ^ 0.3), Reg(595))
@@ -176,6 +178,9 @@ Public Class SettingsTests
                     App.Forms.Form1.RadioButtonFactoryCalibration.Checked = True
                 End Sub)
         Assert.Equal(0, Reg(577))
+        App.FileAnswers.Enqueue(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"), "cal.txt"))
+        App.Run(Sub() App.Handle(App.Forms.Form1, "ButtonSaveCalToFile_Click"))
+        Assert.Contains(App.TakeMessages(), Function(m) m.StartsWith("The file could not be written:"))
     End Sub
 
     <Fact>

@@ -74,16 +74,7 @@ Public Class SphereTests
         For Each Extension As String In {".bin", ".txt"}
             Dim Seen = App.Run(Function()
                                    Dim Main = App.Forms.Form1
-                                   Dim Samples As New FileParams()
-                                   For i As Integer = 0 To 1023
-                                       Samples.Data1(i) = 1000
-                                       Samples.Data2(i) = 52429
-                                       Samples.Data3(i) = 32768
-                                       Samples.Data4(i) = 58982
-                                   Next
-                                   Main.System_Filename = IO.Path.Combine(IO.Path.GetTempPath(), "sphere" & Extension)
-                                   Main.CancelTransfer = False
-                                   Main.FileIO.SaveData(Samples)
+                                   App.SaveSteadyFile(IO.Path.Combine(IO.Path.GetTempPath(), "sphere" & Extension), 52429, 32768, 58982)
                                    Main.OpenSphereFr()
                                    App.Forms.SphereFR.RadioButtonFile.Checked = True
                                    Return Main.System_Filename
