@@ -1207,7 +1207,6 @@ Public Class PM_Comm
                 'fail with message box: LAN Fail
                 Form1.AddToLogFile(Form1.LOGFILE_FULLPATHNAME, "Connection failed." & vbCr)
                 MsgBox("TCP Connection to " & IP_Address & " failed.")
-                Local_RM_Connection.Close()
             Else
 
 
@@ -1240,7 +1239,6 @@ Public Class PM_Comm
                 RetInt = ReadRegisterLAN_RAW(Local_RM_Connection, sRequest, sRegister)
                 If RetInt < 32 Then
                     MsgBox("Cannot read from Device: " & RetInt)
-                    Local_RM_Connection.Close()
                     Exit Function
                 Else
                     Dim sLocalString As New ASCIIEncoding
@@ -1271,16 +1269,14 @@ Public Class PM_Comm
                             Form1.ToolsToolStripMenuItem.Enabled = True
                             Form1.ButtonLanConnect.Enabled = False
                             ' The socket is stored and IsConnectedByLAN is set only after the name
-                            ' and serial reads succeed. Every failure path closes it and returns 0.
+                            ' and serial reads succeed. Every failure path returns 0.
                             Dev.DevSocket = Local_RM_Connection
                             Dev.IsConnectedByLAN = True
                             Return 1
                         End If
-                        Local_RM_Connection.Close()
 
                     Else
                         MsgBox("Device is not a PM1000: " & RetStr)
-                        Local_RM_Connection.Close()
                         Exit Function
                     End If
 

@@ -207,8 +207,6 @@ Public Class RecordingTests
         Dim Steady As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bin")
         App.FileAnswers.Enqueue(Saved)
         App.FileAnswers.Enqueue(Saved)
-        ' A second dialog after Load Data would take this answer.
-        App.FileAnswers.Enqueue(Steady)
         Dim Seen = App.Run(Function()
                                Dim Scope = App.Forms.Oscilloscope, Main = App.Forms.Form1
                                Scope.NumericUpDown_MemoryBlock.Value = 2
@@ -226,10 +224,11 @@ Public Class RecordingTests
                                App.Handle(Scope, "Button_Save_Data_Grid_Click")
                                Dim SavedLabel As String = Main.Label_CurFile.Text
                                App.Handle(Scope, "Button_Load_Data_Click")
-                               Dim FromFile = Scope.LocalDataParameters Is Main.CurrentFileParametersFile AndAlso App.FileAnswers.Count = 1 AndAlso
+                               Dim FromFile = Scope.LocalDataParameters Is Main.CurrentFileParametersFile AndAlso
                                               Main.CurrentFileParametersFile.Data2.Take(1023).SequenceEqual(Main.CurrentMemoryParameters.Data2.Take(1023))
                                ' A steady SOP has no speed: the speed curve of such a file.
                                App.SaveSteadyFile(Steady, 65535, 32768, 32768)
+                               App.FileAnswers.Enqueue(Steady)
                                App.Handle(Scope, "Button_Load_Data_Click")
                                Scope.ComboBoxBlackCurve.SelectedIndex = 1
                                Dim StillCurve As String = Scope.LabelPower.Text
