@@ -455,7 +455,7 @@ Start_Found6:
     ''' <summary>
     ''' Reads nine registers in one call. Data_array(i) answers Reg_array(i), so both lists must
     ''' stay in the same order. Status receives the word from register 584, and the return value
-    ''' joins registers 874 (low word) and 875 (high word).
+    ''' joins registers 874 (low word) and 875 (high word). A failed read changes nothing and returns 0.
     ''' </summary>
     Private Function UpdateBarsFrMemory(ByRef Status) As Integer
         Dim err
@@ -487,6 +487,7 @@ Start_Found6:
         Reg_array(8) = 584 'Power_Slit_ULL anzeige in uW
 
         err = Comm.ReadRegister(DevPM, Reg_array, Data_array)
+        If err <> 0 Then Return 0
         Power_ul = 0
         'lesen der uW Werte nur wichtig wenn k-Faktor > 0, alternativ Darstellung ULL als uW Werte
 
@@ -573,7 +574,7 @@ Start_Found6:
     ''' <summary>
     ''' Reads the live values. The error word at 0x200 is read with them and decides whether labels
     ''' and bars are refreshed. Returns registers 0x36A (low) and 0x36B (high) joined into one
-    ''' Integer, even after an error.
+    ''' Integer, even after a device error; a failed read changes nothing and returns 0.
     ''' </summary>
     Private Function UpdateBarsFr() As Integer
 
@@ -668,6 +669,7 @@ Start_Found6:
         Reg_array(8) = &H36B
 
         err = Comm.ReadRegister(DevPM, Reg_array, Data_array)
+        If err <> 0 Then Return 0
 
         Dim err_reg As Integer
 
