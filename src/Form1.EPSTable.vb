@@ -19,15 +19,15 @@ Partial Public Class Form1
 
         ' The control word works out to 33 here. Bit 0 stays set while the acquisition runs and is
         ' polled below until it clears.
-        Comm.WriteRegister(DevPM, 584, CUShort(o * 64 + i * 32 + ak * 4 + 1))
+        Comm.WriteRegister(DevPM, RegSDRAMActive, CUShort(o * 64 + i * 32 + ak * 4 + 1))
         Sleep(20)
-        Comm.WriteRegister(DevEPS, 226, CByte(3))
+        Comm.WriteRegister(DevEPS, 226, 3)
         Dim tstatus As Integer = 1
         Dim abbr As Boolean = False
         Dim nowx As DateTime = Now
         Dim cktime As TimeSpan
         While tstatus = 1 And abbr = False
-            Comm.ReadRegister(DevPM, 584, tstatus)
+            Comm.ReadRegister(DevPM, RegSDRAMActive, tstatus)
             tstatus = tstatus Mod 2
             cktime = TimeSpan.FromTicks(Now().Ticks - nowx.Ticks)
             ' Waiting stops after about 5 s. The function then returns -1, and the callers treat
@@ -38,7 +38,7 @@ Partial Public Class Form1
             End If
         End While
         ' Register 226 is set back to 2 on both the timeout path and the success path.
-        Comm.WriteRegister(DevEPS, 226, CByte(2))
+        Comm.WriteRegister(DevEPS, 226, 2)
         If abbr = True Then
             EPS_MeasTable = -1
             Exit Function
@@ -92,27 +92,27 @@ Partial Public Class Form1
         Dim TmpVolt As DenseMatrix = DenseMatrix.Create(Columns, 16, 0)
         Dim TmpVoltOld As DenseMatrix = DenseMatrix.Create(Columns, 16, 0)
 
-        Comm.WriteRegister(DevEPS, 239, CByte(3))
-        Comm.WriteRegister(DevEPS, 229, CByte(&H7F))
+        Comm.WriteRegister(DevEPS, 239, 3)
+        Comm.WriteRegister(DevEPS, 229, &H7F)
         EPS_WriteTable(TmpVolt, 0)
         Comm.WriteRegister(DevEPS, 228, CUShort(Columns))
         Sleep(100)
-        Comm.WriteRegister(DevEPS, 126, CByte(0))
-        Comm.WriteRegister(DevEPS, 132, CByte(0))
-        Comm.WriteRegister(DevEPS, 224, CByte(0))
-        Comm.WriteRegister(DevEPS, 218, CByte(1))
+        Comm.WriteRegister(DevEPS, 126, 0)
+        Comm.WriteRegister(DevEPS, 132, 0)
+        Comm.WriteRegister(DevEPS, 224, 0)
+        Comm.WriteRegister(DevEPS, 218, 1)
 
-        Comm.WriteRegister(DevEPS, 225, CByte(1))
-        Comm.WriteRegister(DevEPS, 229, CByte(&H7F))
-        Comm.WriteRegister(DevEPS, 220, CByte(0))
+        Comm.WriteRegister(DevEPS, 225, 1)
+        Comm.WriteRegister(DevEPS, 229, &H7F)
+        Comm.WriteRegister(DevEPS, 220, 0)
         Dim repetitionTime As Integer = 25000
         ' The 32-bit repetition time is split into a low word and a high word, e.g. 25000 gives
         ' 25000 and 0.
         Comm.WriteRegister(DevEPS, 222, CUShort(repetitionTime Mod 65536))
         Comm.WriteRegister(DevEPS, 223, CUShort(repetitionTime >> 16))
 
-        Comm.WriteRegister(DevEPS, 226, CByte(2))
-        Comm.WriteRegister(DevEPS, 225, CByte(1))
+        Comm.WriteRegister(DevEPS, 226, 2)
+        Comm.WriteRegister(DevEPS, 225, 1)
         NumBox_ATE.Value = 13
         Numbox_Memory_Exponent.Value = 10
         ComboBoxNormalization.SelectedIndex = 1
@@ -289,7 +289,7 @@ Partial Public Class Form1
         ProgressFormX.Text = "Please wait while optimizing..."
         ProgressFormX.Show()
 
-        Comm.WriteRegister(DevEPS, 229, CByte(0))
+        Comm.WriteRegister(DevEPS, 229, 0)
         Dim Eigenvector As DenseVector = New DenseVector(3)
         For cP1 = 0 To mSin_soll.ColumnCount - 1
             ProgressFormX.Text = "Please wait while optimizing SOP " & cP1 + 1 & " of " & mSin_soll.ColumnCount & "..."

@@ -185,7 +185,7 @@ Partial Public Class Form1
 
     Private Function getStokes_uW()
         Dim Stokes As New DenseVector(4)
-        Comm.ReadRegister(DevPM, &H20A, DummyInt)
+        Comm.ReadRegister(DevPM, RegCurrentPowerInuW, DummyInt)
         Stokes(0) = DummyInt
         Comm.ReadRegister(DevPM, &H20B, DummyInt)
         Stokes(0) = Stokes(0) + DummyInt / 65536

@@ -484,7 +484,7 @@ Start_Found6:
         Reg_array(5) = 737 'Stokes_2
         Reg_array(6) = 874 'Stokes_3
         Reg_array(7) = 875
-        Reg_array(8) = 584 'Power_Slit_ULL anzeige in uW
+        Reg_array(8) = RegSDRAMActive 'Power_Slit_ULL anzeige in uW
 
         err = Comm.ReadRegister(DevPM, Reg_array, Data_array)
         If err <> 0 Then Return 0
@@ -599,7 +599,7 @@ Start_Found6:
             Reg_array(8) = &H36B
         Else
             Reg_array(0) = &H200
-            Reg_array(1) = CType(RegCurrentPowerInuW, UShort) '&H20A
+            Reg_array(1) = RegCurrentPowerInuW '&H20A
             Reg_array(2) = (RegCurrentPowerInuW + 1US)
             Reg_array(3) = &H218
             Reg_array(4) = &H21C
@@ -622,7 +622,7 @@ Start_Found6:
             Data_array(1) = 0
             Data_array(2) = 0
         Else
-            Reg_array(1) = CType(RegCurrentPowerInuW, UShort) '&H20A
+            Reg_array(1) = RegCurrentPowerInuW '&H20A
             Reg_array(2) = (RegCurrentPowerInuW + 1US)
 
             Data_array(1) = 0

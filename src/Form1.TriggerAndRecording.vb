@@ -273,7 +273,7 @@ Partial Public Class Form1
 
 
             Me.GUI_AutoActivate = False
-            Comm.WriteRegister(DevPM, 584, CUShort(&H1))
+            Comm.WriteRegister(DevPM, RegSDRAMActive, &H1)
 
         Else
             RecordingIsCancelled = False
@@ -299,9 +299,9 @@ Partial Public Class Form1
         Comm.WriteRegister(DevPM, 608, 0)
 
         If ComboBoxRecordStokesDOP.SelectedIndex = 0 Then
-            Comm.WriteRegister(DevPM, RegSdramPowerDop, 0 * CUShort(&H1))
+            Comm.WriteRegister(DevPM, RegSdramPowerDop, 0)
         Else
-            Comm.WriteRegister(DevPM, RegSdramPowerDop, 1 * CUShort(&H1))
+            Comm.WriteRegister(DevPM, RegSdramPowerDop, 1)
         End If
 
         If CheckBoxAutoPowerLeftShift.Checked Then
@@ -336,7 +336,7 @@ Partial Public Class Form1
 
         EventDataTimeStampsActivated = False
         If Not (CheckBoxTriggerEvent.Checked) Then
-            Comm.WriteRegister(DevPM, 584, CUShort(&H1))
+            Comm.WriteRegister(DevPM, RegSDRAMActive, &H1)
             My.Settings.LastRegWasCyclic = False
 
 
@@ -375,10 +375,10 @@ Partial Public Class Form1
                     ' For multiple events the block count goes to register 594. A single event
                     ' writes 0 there and uses a different control word in 584.
                     Comm.WriteRegister(DevPM, 594, CUShort(Temp))
-                    Comm.WriteRegister(DevPM, 584, CUShort(&H1D))
+                    Comm.WriteRegister(DevPM, RegSDRAMActive, &H1D)
                 Else
                     Comm.WriteRegister(DevPM, 594, 0)
-                    Comm.WriteRegister(DevPM, 584, CUShort(&H5))
+                    Comm.WriteRegister(DevPM, RegSDRAMActive, &H5)
                 End If
                 My.Settings.LastRegWasCyclic = True
 

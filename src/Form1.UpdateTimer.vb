@@ -238,7 +238,7 @@ Partial Public Class Form1
                 ProgressBarModulationDepth.Value = ModDepth * 100
             End If
 
-            Comm.ReadRegister(DevPM, 584, CurrentBlockfull)
+            Comm.ReadRegister(DevPM, RegSDRAMActive, CurrentBlockfull)
             CurrentBlock = CurrentBlockfull >> 15
 
             Comm.ReadRegister(DevPM, RegCurBlock, CurBlock_tmp)
