@@ -329,7 +329,7 @@ Partial Public Class Form1
 
 #Region "MainMenu"
 
-    Private Sub CheckBox_AutoActivate_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_MultipleEvents.CheckedChanged
+    Private Sub CheckBox_MultipleEvents_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_MultipleEvents.CheckedChanged
         If CheckBox_MultipleEvents.Checked Then
             ' Checking this forces trigger event on. Unchecking leaves it as it is.
             CheckBoxTriggerEvent.Checked = True

@@ -153,7 +153,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub NumericUpDown4_ValueChanged(sender As Object, e As EventArgs) Handles Numbox_Trigger_Threshold.ValueChanged
+    Private Sub Numbox_Trigger_Threshold_ValueChanged(sender As Object, e As EventArgs) Handles Numbox_Trigger_Threshold.ValueChanged
         ' Skipped while GUI_Initialize_Active is set, so filling the controls does not write to
         ' the device.
         If Not (GUI_Initialize_Active) Then

@@ -3,7 +3,7 @@ Public Class PDL_Extinction_Form
 
     End Sub
 
-    Private Sub PDL_Ectinction_Close_Click(sender As Object, e As EventArgs) Handles PDL_Extinction_Close.Click
+    Private Sub PDL_Extinction_Close_Click(sender As Object, e As EventArgs) Handles PDL_Extinction_Close.Click
         Form1.Enabled = True
         ' Hide, not Close, keeps this instance and its entered step and attenuation values.
         Me.Hide()
