@@ -36,7 +36,7 @@ Partial Class Form1
         Me.Label_Connected = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.NumBox_ATE = New System.Windows.Forms.NumericUpDown()
-        Me.CLoseButton = New System.Windows.Forms.Button()
+        Me.CloseButton = New System.Windows.Forms.Button()
         Me.Button_Show_Sphere_Live = New System.Windows.Forms.Button()
         Me.LabelSamplingRate = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
@@ -69,10 +69,10 @@ Partial Class Form1
         Me.GroupBoxGateTrigRisFal = New System.Windows.Forms.GroupBox()
         Me.RadioButtonIntGateTrigActLow1 = New System.Windows.Forms.RadioButton()
         Me.RadioButtonIntGateTrigActLow0 = New System.Windows.Forms.RadioButton()
-        Me.GroupBoxPowerEvenctEdge = New System.Windows.Forms.GroupBox()
+        Me.GroupBoxPowerEventEdge = New System.Windows.Forms.GroupBox()
         Me.RadioButtonPowGateTrigActLow1 = New System.Windows.Forms.RadioButton()
         Me.RadioButtonPowGateTrigActLow0 = New System.Windows.Forms.RadioButton()
-        Me.GroupBoxPowerEvenctTrigGat = New System.Windows.Forms.GroupBox()
+        Me.GroupBoxPowerEventTrigGat = New System.Windows.Forms.GroupBox()
         Me.RadioButtonPowGateTrig0 = New System.Windows.Forms.RadioButton()
         Me.RadioButtonPowGateTrig1 = New System.Windows.Forms.RadioButton()
         Me.RadioButtonPowGateTrig2 = New System.Windows.Forms.RadioButton()
@@ -148,7 +148,7 @@ Partial Class Form1
         Me.LabelCurrentModulationDepth = New System.Windows.Forms.Label()
         Me.Label37 = New System.Windows.Forms.Label()
         Me.GroupBoxDemodulation = New System.Windows.Forms.GroupBox()
-        Me.LabelMeasuermentDelay = New System.Windows.Forms.Label()
+        Me.LabelMeasurementDelay = New System.Windows.Forms.Label()
         Me.NumericUpDownMeasDelay = New System.Windows.Forms.NumericUpDown()
         Me.Label36 = New System.Windows.Forms.Label()
         Me.CheckBoxDifferentialMeas = New System.Windows.Forms.CheckBox()
@@ -183,7 +183,7 @@ Partial Class Form1
         Me.ToolStripTimestamp = New System.Windows.Forms.ToolStripComboBox()
         Me.AutoSaveFilesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ComboBoxSaveIndexFile = New System.Windows.Forms.ToolStripComboBox()
-        Me.AutSaveFilesSubdirectoriesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AutoSaveFilesSubdirectoriesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripComboBoxSubDirs = New System.Windows.Forms.ToolStripComboBox()
         Me.PreTriggerDataRatio = New System.Windows.Forms.ToolStripMenuItem()
         Me.ComboBoxPreTriggerDataRatio = New System.Windows.Forms.ToolStripComboBox()
@@ -225,8 +225,8 @@ Partial Class Form1
         Me.TabPage2.SuspendLayout()
         Me.GroupBoxDispGating.SuspendLayout()
         Me.GroupBoxGateTrigRisFal.SuspendLayout()
-        Me.GroupBoxPowerEvenctEdge.SuspendLayout()
-        Me.GroupBoxPowerEvenctTrigGat.SuspendLayout()
+        Me.GroupBoxPowerEventEdge.SuspendLayout()
+        Me.GroupBoxPowerEventTrigGat.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
         CType(Me.NumBoxBNCDelayClkExp, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.NumBoxBNCDelayTau, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -518,14 +518,14 @@ Partial Class Form1
         Me.NumBox_ATE.TabIndex = 42
         Me.NumBox_ATE.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
-        'CLoseButton
+        'CloseButton
         '
-        Me.CLoseButton.Location = New System.Drawing.Point(544, 367)
-        Me.CLoseButton.Name = "CLoseButton"
-        Me.CLoseButton.Size = New System.Drawing.Size(79, 23)
-        Me.CLoseButton.TabIndex = 44
-        Me.CLoseButton.Text = "Close"
-        Me.CLoseButton.UseVisualStyleBackColor = True
+        Me.CloseButton.Location = New System.Drawing.Point(544, 367)
+        Me.CloseButton.Name = "CloseButton"
+        Me.CloseButton.Size = New System.Drawing.Size(79, 23)
+        Me.CloseButton.TabIndex = 44
+        Me.CloseButton.Text = "Close"
+        Me.CloseButton.UseVisualStyleBackColor = True
         '
         'Button_Show_Sphere_Live
         '
@@ -772,8 +772,8 @@ Partial Class Form1
         '
         Me.TabPage2.Controls.Add(Me.GroupBoxDispGating)
         Me.TabPage2.Controls.Add(Me.GroupBoxGateTrigRisFal)
-        Me.TabPage2.Controls.Add(Me.GroupBoxPowerEvenctEdge)
-        Me.TabPage2.Controls.Add(Me.GroupBoxPowerEvenctTrigGat)
+        Me.TabPage2.Controls.Add(Me.GroupBoxPowerEventEdge)
+        Me.TabPage2.Controls.Add(Me.GroupBoxPowerEventTrigGat)
         Me.TabPage2.Controls.Add(Me.GroupBox3)
         Me.TabPage2.Controls.Add(Me.GroupBox2)
         Me.TabPage2.Controls.Add(Me.GroupBox1)
@@ -859,16 +859,16 @@ Partial Class Form1
         Me.RadioButtonIntGateTrigActLow0.Text = "Rising edge / active high"
         Me.RadioButtonIntGateTrigActLow0.UseVisualStyleBackColor = True
         '
-        'GroupBoxPowerEvenctEdge
+        'GroupBoxPowerEventEdge
         '
-        Me.GroupBoxPowerEvenctEdge.Controls.Add(Me.RadioButtonPowGateTrigActLow1)
-        Me.GroupBoxPowerEvenctEdge.Controls.Add(Me.RadioButtonPowGateTrigActLow0)
-        Me.GroupBoxPowerEvenctEdge.Enabled = False
-        Me.GroupBoxPowerEvenctEdge.Location = New System.Drawing.Point(137, 97)
-        Me.GroupBoxPowerEvenctEdge.Name = "GroupBoxPowerEvenctEdge"
-        Me.GroupBoxPowerEvenctEdge.Size = New System.Drawing.Size(149, 49)
-        Me.GroupBoxPowerEvenctEdge.TabIndex = 89
-        Me.GroupBoxPowerEvenctEdge.TabStop = False
+        Me.GroupBoxPowerEventEdge.Controls.Add(Me.RadioButtonPowGateTrigActLow1)
+        Me.GroupBoxPowerEventEdge.Controls.Add(Me.RadioButtonPowGateTrigActLow0)
+        Me.GroupBoxPowerEventEdge.Enabled = False
+        Me.GroupBoxPowerEventEdge.Location = New System.Drawing.Point(137, 97)
+        Me.GroupBoxPowerEventEdge.Name = "GroupBoxPowerEventEdge"
+        Me.GroupBoxPowerEventEdge.Size = New System.Drawing.Size(149, 49)
+        Me.GroupBoxPowerEventEdge.TabIndex = 89
+        Me.GroupBoxPowerEventEdge.TabStop = False
         '
         'RadioButtonPowGateTrigActLow1
         '
@@ -892,19 +892,19 @@ Partial Class Form1
         Me.RadioButtonPowGateTrigActLow0.Text = "Rising edge / active high"
         Me.RadioButtonPowGateTrigActLow0.UseVisualStyleBackColor = True
         '
-        'GroupBoxPowerEvenctTrigGat
+        'GroupBoxPowerEventTrigGat
         '
-        Me.GroupBoxPowerEvenctTrigGat.Controls.Add(Me.RadioButtonPowGateTrig0)
-        Me.GroupBoxPowerEvenctTrigGat.Controls.Add(Me.RadioButtonPowGateTrig1)
-        Me.GroupBoxPowerEvenctTrigGat.Controls.Add(Me.RadioButtonPowGateTrig2)
-        Me.GroupBoxPowerEvenctTrigGat.Enabled = False
-        Me.GroupBoxPowerEvenctTrigGat.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.GroupBoxPowerEvenctTrigGat.Location = New System.Drawing.Point(16, 83)
-        Me.GroupBoxPowerEvenctTrigGat.Name = "GroupBoxPowerEvenctTrigGat"
-        Me.GroupBoxPowerEvenctTrigGat.Size = New System.Drawing.Size(127, 69)
-        Me.GroupBoxPowerEvenctTrigGat.TabIndex = 89
-        Me.GroupBoxPowerEvenctTrigGat.TabStop = False
-        Me.GroupBoxPowerEvenctTrigGat.Text = "Internal: Power event"
+        Me.GroupBoxPowerEventTrigGat.Controls.Add(Me.RadioButtonPowGateTrig0)
+        Me.GroupBoxPowerEventTrigGat.Controls.Add(Me.RadioButtonPowGateTrig1)
+        Me.GroupBoxPowerEventTrigGat.Controls.Add(Me.RadioButtonPowGateTrig2)
+        Me.GroupBoxPowerEventTrigGat.Enabled = False
+        Me.GroupBoxPowerEventTrigGat.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.GroupBoxPowerEventTrigGat.Location = New System.Drawing.Point(16, 83)
+        Me.GroupBoxPowerEventTrigGat.Name = "GroupBoxPowerEventTrigGat"
+        Me.GroupBoxPowerEventTrigGat.Size = New System.Drawing.Size(127, 69)
+        Me.GroupBoxPowerEventTrigGat.TabIndex = 89
+        Me.GroupBoxPowerEventTrigGat.TabStop = False
+        Me.GroupBoxPowerEventTrigGat.Text = "Internal: Power event"
         '
         'RadioButtonPowGateTrig0
         '
@@ -1723,7 +1723,7 @@ Partial Class Form1
         '
         'GroupBoxDemodulation
         '
-        Me.GroupBoxDemodulation.Controls.Add(Me.LabelMeasuermentDelay)
+        Me.GroupBoxDemodulation.Controls.Add(Me.LabelMeasurementDelay)
         Me.GroupBoxDemodulation.Controls.Add(Me.NumericUpDownMeasDelay)
         Me.GroupBoxDemodulation.Controls.Add(Me.Label36)
         Me.GroupBoxDemodulation.Controls.Add(Me.CheckBoxDifferentialMeas)
@@ -1735,14 +1735,14 @@ Partial Class Form1
         Me.GroupBoxDemodulation.TabStop = False
         Me.GroupBoxDemodulation.Text = "Demodulation"
         '
-        'LabelMeasuermentDelay
+        'LabelMeasurementDelay
         '
-        Me.LabelMeasuermentDelay.AutoSize = True
-        Me.LabelMeasuermentDelay.Location = New System.Drawing.Point(211, 52)
-        Me.LabelMeasuermentDelay.Name = "LabelMeasuermentDelay"
-        Me.LabelMeasuermentDelay.Size = New System.Drawing.Size(27, 13)
-        Me.LabelMeasuermentDelay.TabIndex = 7
-        Me.LabelMeasuermentDelay.Text = "0 ns"
+        Me.LabelMeasurementDelay.AutoSize = True
+        Me.LabelMeasurementDelay.Location = New System.Drawing.Point(211, 52)
+        Me.LabelMeasurementDelay.Name = "LabelMeasurementDelay"
+        Me.LabelMeasurementDelay.Size = New System.Drawing.Size(27, 13)
+        Me.LabelMeasurementDelay.TabIndex = 7
+        Me.LabelMeasurementDelay.Text = "0 ns"
         '
         'NumericUpDownMeasDelay
         '
@@ -1897,7 +1897,7 @@ Partial Class Form1
         '
         'ToolStripMenuItem1
         '
-        Me.ToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HighSensitivityModeToolStripMenuItem, Me.OrientationOfS3ToolStripMenuItem, Me.AutoAveragingAtLowInputPowerToolStripMenuItem, Me.NonnormalizedSOPSetupToolStripMenuItem, Me.ToolStripMenuItem6, Me.ToolStripMenuItem4, Me.ToolStripTimestamp8, Me.AutoSaveFilesToolStripMenuItem, Me.AutSaveFilesSubdirectoriesToolStripMenuItem, Me.PreTriggerDataRatio})
+        Me.ToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HighSensitivityModeToolStripMenuItem, Me.OrientationOfS3ToolStripMenuItem, Me.AutoAveragingAtLowInputPowerToolStripMenuItem, Me.NonnormalizedSOPSetupToolStripMenuItem, Me.ToolStripMenuItem6, Me.ToolStripMenuItem4, Me.ToolStripTimestamp8, Me.AutoSaveFilesToolStripMenuItem, Me.AutoSaveFilesSubdirectoriesToolStripMenuItem, Me.PreTriggerDataRatio})
         Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
         Me.ToolStripMenuItem1.Size = New System.Drawing.Size(61, 20)
         Me.ToolStripMenuItem1.Text = "Settings"
@@ -2007,12 +2007,12 @@ Partial Class Form1
         Me.ComboBoxSaveIndexFile.Name = "ComboBoxSaveIndexFile"
         Me.ComboBoxSaveIndexFile.Size = New System.Drawing.Size(121, 23)
         '
-        'AutSaveFilesSubdirectoriesToolStripMenuItem
+        'AutoSaveFilesSubdirectoriesToolStripMenuItem
         '
-        Me.AutSaveFilesSubdirectoriesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripComboBoxSubDirs})
-        Me.AutSaveFilesSubdirectoriesToolStripMenuItem.Name = "AutSaveFilesSubdirectoriesToolStripMenuItem"
-        Me.AutSaveFilesSubdirectoriesToolStripMenuItem.Size = New System.Drawing.Size(306, 22)
-        Me.AutSaveFilesSubdirectoriesToolStripMenuItem.Text = "Auto-Save Subdirectories"
+        Me.AutoSaveFilesSubdirectoriesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripComboBoxSubDirs})
+        Me.AutoSaveFilesSubdirectoriesToolStripMenuItem.Name = "AutoSaveFilesSubdirectoriesToolStripMenuItem"
+        Me.AutoSaveFilesSubdirectoriesToolStripMenuItem.Size = New System.Drawing.Size(306, 22)
+        Me.AutoSaveFilesSubdirectoriesToolStripMenuItem.Text = "Auto-Save Subdirectories"
         '
         'ToolStripComboBoxSubDirs
         '
@@ -2280,7 +2280,7 @@ Partial Class Form1
         Me.Controls.Add(Me.LabelStatus)
         Me.Controls.Add(Me.GroupBoxControls)
         Me.Controls.Add(Me.TabControl1)
-        Me.Controls.Add(Me.CLoseButton)
+        Me.Controls.Add(Me.CloseButton)
         Me.Controls.Add(Me.Label_Connected)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Button_Show_Sphere_Live)
@@ -2309,10 +2309,10 @@ Partial Class Form1
         Me.GroupBoxDispGating.PerformLayout()
         Me.GroupBoxGateTrigRisFal.ResumeLayout(False)
         Me.GroupBoxGateTrigRisFal.PerformLayout()
-        Me.GroupBoxPowerEvenctEdge.ResumeLayout(False)
-        Me.GroupBoxPowerEvenctEdge.PerformLayout()
-        Me.GroupBoxPowerEvenctTrigGat.ResumeLayout(False)
-        Me.GroupBoxPowerEvenctTrigGat.PerformLayout()
+        Me.GroupBoxPowerEventEdge.ResumeLayout(False)
+        Me.GroupBoxPowerEventEdge.PerformLayout()
+        Me.GroupBoxPowerEventTrigGat.ResumeLayout(False)
+        Me.GroupBoxPowerEventTrigGat.PerformLayout()
         Me.GroupBox3.ResumeLayout(False)
         Me.GroupBox3.PerformLayout()
         CType(Me.NumBoxBNCDelayClkExp, System.ComponentModel.ISupportInitialize).EndInit()
@@ -2394,7 +2394,7 @@ Partial Class Form1
     Friend WithEvents Label3 As Label
     Friend WithEvents NumBox_ATE As NumericUpDown
     Friend WithEvents Label5 As Label
-    Friend WithEvents CLoseButton As Button
+    Friend WithEvents CloseButton As Button
     Friend WithEvents Button_Show_Sphere_Live As Button
     Friend WithEvents LabelSamplingRate As Label
     Friend WithEvents Label15 As Label
@@ -2470,10 +2470,10 @@ Partial Class Form1
     Friend WithEvents ToolStripTimestamp8 As ToolStripMenuItem
     Friend WithEvents ToolStripTimestamp As ToolStripComboBox
     Friend WithEvents Button_SOP_Speed As Button
-    Friend WithEvents GroupBoxPowerEvenctEdge As GroupBox
+    Friend WithEvents GroupBoxPowerEventEdge As GroupBox
     Friend WithEvents RadioButtonPowGateTrigActLow1 As RadioButton
     Friend WithEvents RadioButtonPowGateTrigActLow0 As System.Windows.Forms.RadioButton
-    Friend WithEvents GroupBoxPowerEvenctTrigGat As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBoxPowerEventTrigGat As System.Windows.Forms.GroupBox
     Friend WithEvents RadioButtonPowGateTrig0 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButtonPowGateTrig1 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButtonPowGateTrig2 As System.Windows.Forms.RadioButton
@@ -2511,7 +2511,7 @@ Partial Class Form1
     Friend WithEvents CheckBoxExclDispFromGating As CheckBox
     Friend WithEvents TabPage6 As TabPage
     Friend WithEvents GroupBoxDemodulation As GroupBox
-    Friend WithEvents LabelMeasuermentDelay As Label
+    Friend WithEvents LabelMeasurementDelay As Label
     Friend WithEvents NumericUpDownMeasDelay As NumericUpDown
     Friend WithEvents Label36 As Label
     Friend WithEvents CheckBoxDifferentialMeas As CheckBox
@@ -2540,7 +2540,7 @@ Partial Class Form1
     Friend WithEvents Label13 As Label
     Friend WithEvents ProgressBarFile As ProgressBar
     Friend WithEvents Label12 As Label
-    Friend WithEvents AutSaveFilesSubdirectoriesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AutoSaveFilesSubdirectoriesToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripComboBoxSubDirs As ToolStripComboBox
     Friend WithEvents ButtonShowDeviceInfo As Button
     Friend WithEvents RadioButtonUsbDevice As RadioButton

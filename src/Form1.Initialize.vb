@@ -450,8 +450,8 @@ Partial Public Class Form1
         Me.Label_ReferenceSOP.Text = "[" & Format(ReferenceSop_Dummy(0), "0.00") & "; " & Format(ReferenceSop_Dummy(1), "0.00") & "; " & Format(ReferenceSop_Dummy(2), "0.00") & "]"
 
         If SupportsPowerEvents = True Then
-            GroupBoxPowerEvenctTrigGat.Enabled = True
-            GroupBoxPowerEvenctEdge.Enabled = True
+            GroupBoxPowerEventTrigGat.Enabled = True
+            GroupBoxPowerEventEdge.Enabled = True
 
             'Power trigger reference value
             Comm.ReadRegister(DevPM, RegPowTriggerRef, x)

@@ -61,7 +61,7 @@ Partial Public Class Form1
     Public PoincObjectSizeRad As Single = 0
 
     Public TimeLastAutoClear As DateTime = Now
-    Public SensivityModeEnabled As Boolean = False
+    Public SensitivityModeEnabled As Boolean = False
 
     Public SphereLive As Boolean = False
     Public SphereFile As Boolean = False
@@ -216,10 +216,10 @@ Partial Public Class Form1
 
         'verfügbare USB-Geräte suchen
         If DemoMode = False Then
-            Dim DeviceCount As String = vbNullChar   'Try to avoid Invalid data...
+            Dim DeviceString As String = vbNullChar   'Try to avoid Invalid data...
             Dim DevIndex As Integer
 
-            FT_Status = FT_GetNumberOfDevices(i, DeviceCount, &H80000000)
+            FT_Status = FT_GetNumberOfDevices(i, DeviceString, &H80000000)
 
             If FT_Status <> FT_OK Then Exit Sub ' error
 
@@ -229,12 +229,12 @@ Partial Public Class Form1
             For DevIndex = 1 To i
                 ' The buffer is refilled before each call, and the description is cut at the first
                 ' null character.
-                DeviceCount = Space(64)
+                DeviceString = Space(64)
 
                 ' Get device #i's string for its ID.
-                FT_Status = FT_GetDeviceString((DevIndex - 1), DeviceCount, &H40000002)
+                FT_Status = FT_GetDeviceString((DevIndex - 1), DeviceString, &H40000002)
                 If FT_Status = FT_OK Then
-                    FT_Description = Strings.Left(DeviceCount, InStr(1, DeviceCount, vbNullChar) - 1)
+                    FT_Description = Strings.Left(DeviceString, InStr(1, DeviceString, vbNullChar) - 1)
                     ' Only devices whose description starts with "PM" are offered.
                     If FT_Description.StartsWith("PM") Then
                         ComPortBox1.Items.Add(FT_Description)

@@ -440,7 +440,7 @@ Partial Public Class Form1
         End If
 
         ' One count of register 610 is shown as 10 ns.
-        LabelMeasuermentDelay.Text = Format((10 * (NumericUpDownMeasDelay.Value)), "0 ns")
+        LabelMeasurementDelay.Text = Format((10 * (NumericUpDownMeasDelay.Value)), "0 ns")
 
     End Sub
 

@@ -57,7 +57,7 @@ Partial Public Class Form1
 
         ' Only the right-hand square, ysize wide, is searched. For example, xsize 600 and ysize
         ' 400 give columns 200 to 599.
-        Dim SphareOffset As Integer = xsize - ysize
+        Dim SphereOffset As Integer = xsize - ysize
         Dim Threshold As Byte
         Dim Threshold_Green As Byte
         Dim Threshold_Blue As Byte
@@ -81,7 +81,7 @@ Partial Public Class Form1
                 Threshold_Blue = 0
             End If
             'Restrict point search to half sphere
-            For XX As Integer = SphareOffset To xsize - 1
+            For XX As Integer = SphereOffset To xsize - 1
                 For YY As Integer = 0 To ysize - 1
                     ' Byte index of the pixel: with xsize 600, XX 200 and YY 1 it is 2400 + 800 =
                     ' 3200. Bytes +0 to +2 are compared and +3 is ignored.
@@ -97,7 +97,7 @@ Partial Public Class Form1
             Next
 Start_Found:
             'Restrict point search to half sphere
-            For XX As Integer = xsize - 1 To SphareOffset Step -1
+            For XX As Integer = xsize - 1 To SphereOffset Step -1
                 For YY As Integer = 0 To ysize - 1
                     XY = (4 * xsize * YY) + 4 * XX
                     'Test for Pixel on Outline
@@ -114,7 +114,7 @@ Stop_Found:
 
             'Restrict point search to half sphere
             For YY As Integer = 0 To ysize - 1
-                For XX As Integer = SphareOffset To xsize - 1
+                For XX As Integer = SphereOffset To xsize - 1
                     XY = (4 * xsize * YY) + 4 * XX
                     'Test for Pixel on Outline
                     If (rgbValues(XY + 0) = Threshold) And (rgbValues(XY + 1) = Threshold_Green) And (rgbValues(XY + 2) = Threshold_Blue) Then
@@ -128,7 +128,7 @@ Start_Found2:
 
             'Restrict point search to half sphere
             For YY As Integer = ysize - 1 To 0 Step -1
-                For XX As Integer = SphareOffset To xsize - 1
+                For XX As Integer = SphereOffset To xsize - 1
                     XY = (4 * xsize * YY) + 4 * XX
                     'Test for Pixel on Outline
                     If (rgbValues(XY + 0) = Threshold) And (rgbValues(XY + 1) = Threshold_Green) And (rgbValues(XY + 2) = Threshold_Blue) Then
@@ -264,12 +264,12 @@ Start_Found6:
             ' The pixel offset from the sphere centre is divided by the radius and clamped to
             ' -1..1. The third component is rebuilt so the vector has length 1, with zero when
             ' rounding pushes x²+y² past 1.
-            StartStokes1(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint1.X - PoincOffset.X) / PoincRadiuis)))
-            StartStokes1(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint1.Y - PoincOffset.Y) / PoincRadiuis)))
+            StartStokes1(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint1.X - PoincOffset.X) / PoincRadius)))
+            StartStokes1(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint1.Y - PoincOffset.Y) / PoincRadius)))
             StartStokes1(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - StartStokes1(0) ^ 2 - StartStokes1(1) ^ 2)))
 
-            EndStokes1(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint1.X - PoincOffset.X) / PoincRadiuis)))
-            EndStokes1(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint1.Y - PoincOffset.Y) / PoincRadiuis)))
+            EndStokes1(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint1.X - PoincOffset.X) / PoincRadius)))
+            EndStokes1(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint1.Y - PoincOffset.Y) / PoincRadius)))
             EndStokes1(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - EndStokes1(0) ^ 2 - EndStokes1(1) ^ 2)))
 
             TargetVector(0) = StartStokes1(0) - EndStokes1(0)
@@ -288,12 +288,12 @@ Start_Found6:
             Dim StartStokes2(2) As Single
             Dim EndStokes2(2) As Single
 
-            StartStokes2(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint2.X - PoincOffset.X) / PoincRadiuis)))
-            StartStokes2(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint2.Y - PoincOffset.Y) / PoincRadiuis)))
+            StartStokes2(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint2.X - PoincOffset.X) / PoincRadius)))
+            StartStokes2(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint2.Y - PoincOffset.Y) / PoincRadius)))
             StartStokes2(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - StartStokes2(0) ^ 2 - StartStokes2(1) ^ 2)))
 
-            EndStokes2(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint2.X - PoincOffset.X) / PoincRadiuis)))
-            EndStokes2(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint2.Y - PoincOffset.Y) / PoincRadiuis)))
+            EndStokes2(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint2.X - PoincOffset.X) / PoincRadius)))
+            EndStokes2(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint2.Y - PoincOffset.Y) / PoincRadius)))
             EndStokes2(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - EndStokes2(0) ^ 2 - EndStokes2(1) ^ 2)))
 
             TargetVector(0) = StartStokes2(0) - EndStokes2(0)
@@ -308,12 +308,12 @@ Start_Found6:
             Dim StartStokes3(2) As Single
             Dim EndStokes3(2) As Single
 
-            StartStokes3(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint3.X - PoincOffset.X) / PoincRadiuis)))
-            StartStokes3(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint3.Y - PoincOffset.Y) / PoincRadiuis)))
+            StartStokes3(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint3.X - PoincOffset.X) / PoincRadius)))
+            StartStokes3(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint3.Y - PoincOffset.Y) / PoincRadius)))
             StartStokes3(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - StartStokes3(0) ^ 2 - StartStokes3(1) ^ 2)))
 
-            EndStokes3(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint4.X - PoincOffset.X) / PoincRadiuis)))
-            EndStokes3(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint4.Y - PoincOffset.Y) / PoincRadiuis)))
+            EndStokes3(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint4.X - PoincOffset.X) / PoincRadius)))
+            EndStokes3(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint4.Y - PoincOffset.Y) / PoincRadius)))
             EndStokes3(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - EndStokes3(0) ^ 2 - EndStokes3(1) ^ 2)))
 
             TargetVector(0) = StartStokes3(0) - EndStokes3(0)
@@ -328,12 +328,12 @@ Start_Found6:
             Dim StartStokes4(2) As Single
             Dim EndStokes4(2) As Single
 
-            StartStokes4(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint4.X - PoincOffset.X) / PoincRadiuis)))
-            StartStokes4(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint4.Y - PoincOffset.Y) / PoincRadiuis)))
+            StartStokes4(0) = CSng(Math.Min(1, Math.Max(-1, (StartPoint4.X - PoincOffset.X) / PoincRadius)))
+            StartStokes4(1) = CSng(Math.Min(1, Math.Max(-1, (StartPoint4.Y - PoincOffset.Y) / PoincRadius)))
             StartStokes4(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - StartStokes4(0) ^ 2 - StartStokes4(1) ^ 2)))
 
-            EndStokes4(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint3.X - PoincOffset.X) / PoincRadiuis)))
-            EndStokes4(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint3.Y - PoincOffset.Y) / PoincRadiuis)))
+            EndStokes4(0) = CSng(Math.Min(1, Math.Max(-1, (EndPoint3.X - PoincOffset.X) / PoincRadius)))
+            EndStokes4(1) = CSng(Math.Min(1, Math.Max(-1, (EndPoint3.Y - PoincOffset.Y) / PoincRadius)))
             EndStokes4(2) = CSng(Sign * Math.Sqrt(Math.Max(0, 1 - EndStokes4(0) ^ 2 - EndStokes4(1) ^ 2)))
 
             TargetVector(0) = StartStokes4(0) - EndStokes4(0)
@@ -559,15 +559,15 @@ Start_Found6:
         SphereFR.PlotBars(Powerdouble)
 
 
-        Dim PowerSphareTest As Integer
+        Dim PowerSphereTest As Integer
 
         ' CInt throws OverflowException once register 875 is 0x8000 or more, because the sum then
         ' passes Int32.MaxValue.
-        PowerSphareTest = CInt(Data_array(6) + 2 ^ 16 * Data_array(7))
+        PowerSphereTest = CInt(Data_array(6) + 2 ^ 16 * Data_array(7))
 
         Status = Data_array(8)
 
-        UpdateBarsFrMemory = PowerSphareTest
+        UpdateBarsFrMemory = PowerSphereTest
 
     End Function
 
@@ -580,7 +580,7 @@ Start_Found6:
 
 
         Dim err
-        Dim PowerSphareTest As Integer = 0
+        Dim PowerSphereTest As Integer = 0
 
         Dim Data_array(8) As UShort
         Dim Reg_array(8) As UShort
@@ -770,8 +770,8 @@ Start_Found6:
         End If
 
         ' Same overflow as in UpdateBarsFrMemory when register 0x36B is 0x8000 or more.
-        PowerSphareTest = CInt(Data_array(7) + 2 ^ 16 * Data_array(8))
-        UpdateBarsFr = PowerSphareTest
+        PowerSphereTest = CInt(Data_array(7) + 2 ^ 16 * Data_array(8))
+        UpdateBarsFr = PowerSphereTest
     End Function
 
     ''' <summary>

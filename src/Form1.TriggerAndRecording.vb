@@ -445,7 +445,7 @@ Partial Public Class Form1
 
 #Region "Form Settings"
 
-    Private Sub CLoseButton_Click(sender As Object, e As EventArgs) Handles CLoseButton.Click
+    Private Sub CloseButton_Click(sender As Object, e As EventArgs) Handles CloseButton.Click
 
         ' The timer is stopped before the disconnects. Each device is disconnected over USB when
         ' that flag is set, otherwise over LAN.
@@ -475,7 +475,7 @@ Partial Public Class Form1
 
     'Attempt to Stop Timer on closing
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' This also runs for the Me.Close call in CLoseButton_Click, so every close path stops the
+        ' This also runs for the Me.Close call in CloseButton_Click, so every close path stops the
         ' timer.
         UpdateTimer.Stop()
     End Sub

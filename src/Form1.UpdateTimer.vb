@@ -36,10 +36,10 @@ Partial Public Class Form1
             ' offset registers the modulation depth uses.
             If (Word >> 2 And 1) > 0 Then
                 LabelSensitiveModeEn.Visible = False
-                SensivityModeEnabled = False
+                SensitivityModeEnabled = False
             Else
                 LabelSensitiveModeEn.Visible = True
-                SensivityModeEnabled = True
+                SensitivityModeEnabled = True
             End If
 
             Comm.ReadRegister(DevPM, 578, Word)
@@ -198,7 +198,7 @@ Partial Public Class Form1
             'Modulation depth
             If TabControl1.SelectedIndex = 5 And TabControl1.TabPages(5).Enabled Then
                 Dim PowerOffset(3) As UShort
-                If SensivityModeEnabled Then
+                If SensitivityModeEnabled Then
                     Comm.ReadRegister(DevPM, 776, PowerOffset(0))
                     Comm.ReadRegister(DevPM, 777, PowerOffset(1))
                     Comm.ReadRegister(DevPM, 778, PowerOffset(2))
@@ -874,7 +874,7 @@ Partial Public Class Form1
                 Marshal.Copy(proxPtr, imageBytesChannelData, 0, imageSizeInByte)
 
 
-                PoincRadiuis = SphereFr.radius
+                PoincRadius = SphereFr.radius
                 PoincOffset.X = SphereFr.osx
                 PoincOffset.Y = SphereFr.osy
                 SphereFr.Label1.Text = String.Format("{0,6:#0.000}", PoincObjectSizeRad)
@@ -903,8 +903,8 @@ Partial Public Class Form1
                         End If
                         Dim PoincCoord As Point
 
-                        PoincCoord.X = Math.Max(0, Math.Min(sstokesg(1) * PoincRadiuis + PoincOffset.X, BitmapPoincEvent.Width - 1))
-                        PoincCoord.Y = Math.Max(0, Math.Min(sstokesg(0) * PoincRadiuis + PoincOffset.Y, BitmapPoincEvent.Height - 1))
+                        PoincCoord.X = Math.Max(0, Math.Min(sstokesg(1) * PoincRadius + PoincOffset.X, BitmapPoincEvent.Width - 1))
+                        PoincCoord.Y = Math.Max(0, Math.Min(sstokesg(0) * PoincRadius + PoincOffset.Y, BitmapPoincEvent.Height - 1))
 
                         Dim position As Integer
                         ' The byte offset assumes 4 bytes per pixel and is clamped so the last

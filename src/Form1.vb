@@ -24,7 +24,7 @@ Partial Public Class Form1
     Private MeasObjectSize_Thread As System.Threading.Thread
     Private PoincObjectStart As Point
     Private PoincObjectEnd As Point
-    Private PoincRadiuis As Integer
+    Private PoincRadius As Integer
     Private PoincOffset As Point
 
     'Sphere
