@@ -116,9 +116,9 @@ Partial Public Class Form1
                 If MeasDUT Then
                     ' Register 0x2E3 takes clock exponent × 512 + tau. Exponent 2 and tau 7 give
                     ' 1031. The DUT run uses the configured delay and the reference run uses zero.
-                    Comm.WriteRegister(DevPM, &H2E3US, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
+                    Comm.WriteRegister(DevPM, &H2E3, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
                 Else
-                    Comm.WriteRegister(DevPM, &H2E3US, 0)
+                    Comm.WriteRegister(DevPM, &H2E3, 0)
                 End If
                 If OptimizeTable And (Not CancelTransfer) Then
                     Dim start As DateTime = Now
@@ -134,10 +134,10 @@ Partial Public Class Form1
                     ' shift of 4 before the table is measured. The combo box and text box are set
                     ' to match the registers.
                     ComboBoxNormalization.SelectedIndex = 0
-                    Comm.WriteRegister(DevPM, RegNormierung, &H0US)
+                    Comm.WriteRegister(DevPM, RegNormierung, &H0)
                     ToolStripPowerReference.Text = 4096 ' mTargetphotocurrent
-                    Comm.WriteRegister(DevPM, RegExtPowRef, 4096US)
-                    Comm.WriteRegister(DevPM, RegPowerLeftShift, 4US)
+                    Comm.WriteRegister(DevPM, RegExtPowRef, 4096)
+                    Comm.WriteRegister(DevPM, RegPowerLeftShift, 4)
 
                     ' The instrument fills one row per state. Transposing gives one column per
                     ' state to match mSin_soll.
@@ -147,7 +147,7 @@ Partial Public Class Form1
                 End If
                 ' This is written after either run, so the register always ends up holding the
                 ' configured delay.
-                Comm.WriteRegister(DevPM, &H2E3US, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
+                Comm.WriteRegister(DevPM, &H2E3, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
             Else
                 If OptimizeTable And (Not CancelTransfer) Then sCalibrateVoltage()
 
@@ -255,14 +255,14 @@ Partial Public Class Form1
         ' Flip Halfwave!
         If CheckBoxSyncBNC1.Checked Then
             ComboBoxNormalization.SelectedIndex = 0
-            Comm.WriteRegister(DevPM, RegNormierung, &H0US)
+            Comm.WriteRegister(DevPM, RegNormierung, &H0)
             ToolStripPowerReference.Text = 4096 ' mTargetphotocurrent
-            Comm.WriteRegister(DevPM, RegExtPowRef, 4096US)
-            Comm.WriteRegister(DevPM, RegPowerLeftShift, 4US)
+            Comm.WriteRegister(DevPM, RegExtPowRef, 4096)
+            Comm.WriteRegister(DevPM, RegPowerLeftShift, 4)
 
             Dim BNCDelayTau As Integer = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - 13))
             Dim BNCDelayClockExp As Byte = CByte(NumBoxBNCDelayClkExp.Value)
-            Comm.WriteRegister(DevPM, &H2E3US, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
+            Comm.WriteRegister(DevPM, &H2E3, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
 
             ' mSin_soll must already have been set by an earlier MeasMueller call.
             mSMess_orig = DenseMatrix.Create(mSin_soll.ColumnCount, 4, 0)

@@ -243,8 +243,7 @@ Start_Found6:
             Sign -= 2
         Loop While Sign >= -1
 
-        ' 0I is an Integer literal widened to Single.
-        StokesValue = 0I
+        StokesValue = 0
 
         If (PointObjectRedPix1 And PointObjectRedPix2) Then
 
@@ -380,7 +379,7 @@ Start_Found6:
         Else
             ' With no marked pixel the size is zero, which the PER label shows as infinite.
             ' StartStokes and StopStokes keep their previous arrays.
-            StokesValue = 0I
+            StokesValue = 0
             PoincObjectStart.X = 0
             PoincObjectStart.Y = 0
             PoincObjectEnd.X = 0
@@ -600,7 +599,7 @@ Start_Found6:
         Else
             Reg_array(0) = &H200
             Reg_array(1) = RegCurrentPowerInuW '&H20A
-            Reg_array(2) = (RegCurrentPowerInuW + 1US)
+            Reg_array(2) = (RegCurrentPowerInuW + 1)
             Reg_array(3) = &H218
             Reg_array(4) = &H21C
             Reg_array(5) = &H21D
@@ -623,7 +622,7 @@ Start_Found6:
             Data_array(2) = 0
         Else
             Reg_array(1) = RegCurrentPowerInuW '&H20A
-            Reg_array(2) = (RegCurrentPowerInuW + 1US)
+            Reg_array(2) = (RegCurrentPowerInuW + 1)
 
             Data_array(1) = 0
             Data_array(2) = 0

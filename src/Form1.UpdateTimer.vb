@@ -51,8 +51,8 @@ Partial Public Class Form1
                 PM_BandSel = GUI_BandSel
                 Sleep(1000)
                 UpdateFreq()
-            ElseIf (Word And &H3S) <> GUI_BandSel Then
-                GUI_BandSel = Word And &H3S
+            ElseIf (Word And &H3) <> GUI_BandSel Then
+                GUI_BandSel = Word And &H3
                 PM_BandSel = GUI_BandSel
                 Sleep(1000)
                 UpdateFreq()

@@ -35,10 +35,10 @@ Public Class Oscilloscope
     Dim GridArray(0 To 40) As String, GridArrayNs(0 To 40) As Single
 
     ' Declare the Pens
-    Dim PenPower As New Pen(Color.Black, 2i)
-    Dim PenStokes1 As New Pen(Color.Red, 2i)
-    Dim PenStokes2 As New Pen(Color.Blue, 2i)
-    Dim PenStokes3 As New Pen(Color.Green, 2i)
+    Dim PenPower As New Pen(Color.Black, 2)
+    Dim PenStokes1 As New Pen(Color.Red, 2)
+    Dim PenStokes2 As New Pen(Color.Blue, 2)
+    Dim PenStokes3 As New Pen(Color.Green, 2)
 
     Private Sub Oscilloscope_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.MaximizeBox = False
@@ -90,47 +90,47 @@ Public Class Oscilloscope
 
         ' This table shares its index with GridArray and holds the same step in ns, so 50000 s is
         ' 5*10^13.
-        GridArrayNs(0) = 5i * 10 ^ 13
-        GridArrayNs(1) = 4i * 10 ^ 13
-        GridArrayNs(2) = 2i * 10 ^ 13
+        GridArrayNs(0) = 5 * 10 ^ 13
+        GridArrayNs(1) = 4 * 10 ^ 13
+        GridArrayNs(2) = 2 * 10 ^ 13
         GridArrayNs(3) = (10 ^ 13)
-        GridArrayNs(4) = 5i * 10 ^ 12
-        GridArrayNs(5) = 2i * 10 ^ 12
+        GridArrayNs(4) = 5 * 10 ^ 12
+        GridArrayNs(5) = 2 * 10 ^ 12
         GridArrayNs(6) = (10 ^ 12)
-        GridArrayNs(7) = 5i * 10 ^ 11
-        GridArrayNs(8) = 2i * 10 ^ 11
+        GridArrayNs(7) = 5 * 10 ^ 11
+        GridArrayNs(8) = 2 * 10 ^ 11
         GridArrayNs(9) = (10 ^ 11)
-        GridArrayNs(10) = 5i * 10 ^ 10
-        GridArrayNs(11) = 4i * 10 ^ 10
-        GridArrayNs(12) = 2i * 10 ^ 10
+        GridArrayNs(10) = 5 * 10 ^ 10
+        GridArrayNs(11) = 4 * 10 ^ 10
+        GridArrayNs(12) = 2 * 10 ^ 10
         GridArrayNs(13) = (10 ^ 10)
-        GridArrayNs(14) = 5i * (10 ^ 9)
-        GridArrayNs(15) = 2i * (10 ^ 9)
+        GridArrayNs(14) = 5 * (10 ^ 9)
+        GridArrayNs(15) = 2 * (10 ^ 9)
         GridArrayNs(16) = (10 ^ 9)
-        GridArrayNs(17) = 500000000i
-        GridArrayNs(18) = 200000000i
-        GridArrayNs(19) = 100000000i
-        GridArrayNs(20) = 50000000i
-        GridArrayNs(21) = 40000000i
-        GridArrayNs(22) = 20000000i
-        GridArrayNs(23) = 10000000i
-        GridArrayNs(24) = 5000000i
-        GridArrayNs(25) = 2000000i
-        GridArrayNs(26) = 1000000i
-        GridArrayNs(27) = 500000i
-        GridArrayNs(28) = 200000i
-        GridArrayNs(29) = 100000i
-        GridArrayNs(30) = 50000i
-        GridArrayNs(31) = 40000i
-        GridArrayNs(32) = 20000i
-        GridArrayNs(33) = 10000i
-        GridArrayNs(34) = 5000i
-        GridArrayNs(35) = 2000i
-        GridArrayNs(36) = 1000i
-        GridArrayNs(37) = 500i
-        GridArrayNs(38) = 200i
-        GridArrayNs(39) = 100i
-        GridArrayNs(40) = 50i
+        GridArrayNs(17) = 500000000
+        GridArrayNs(18) = 200000000
+        GridArrayNs(19) = 100000000
+        GridArrayNs(20) = 50000000
+        GridArrayNs(21) = 40000000
+        GridArrayNs(22) = 20000000
+        GridArrayNs(23) = 10000000
+        GridArrayNs(24) = 5000000
+        GridArrayNs(25) = 2000000
+        GridArrayNs(26) = 1000000
+        GridArrayNs(27) = 500000
+        GridArrayNs(28) = 200000
+        GridArrayNs(29) = 100000
+        GridArrayNs(30) = 50000
+        GridArrayNs(31) = 40000
+        GridArrayNs(32) = 20000
+        GridArrayNs(33) = 10000
+        GridArrayNs(34) = 5000
+        GridArrayNs(35) = 2000
+        GridArrayNs(36) = 1000
+        GridArrayNs(37) = 500
+        GridArrayNs(38) = 200
+        GridArrayNs(39) = 100
+        GridArrayNs(40) = 50
 
         ' Ensure correct start of scope
         MemoryZoomLevel = 25 - Form1.LastMeasMemoryExponent
