@@ -170,12 +170,12 @@ Partial Public Class Form1
             ' 524 is the largest delay the 9-bit field can encode with the offset of 13 (511 +
             ' 13).
             Me.NumBoxBNCDelayTau.Maximum = 524
-            Me.NumBoxBNCDelayTau.Minimum = 13
+            Me.NumBoxBNCDelayTau.Minimum = BNCDelayOffset
             Me.FlexibleBNCDelay = True
         Else
             Me.FlexibleBNCDelay = False
             Me.NumBoxBNCDelayTau.Maximum = 140
-            Me.NumBoxBNCDelayTau.Minimum = 13
+            Me.NumBoxBNCDelayTau.Minimum = BNCDelayOffset
             Me.NumBoxBNCDelayClkExp.Value = 0
             Me.NumBoxBNCDelayClkExp.Enabled = False
         End If
@@ -379,7 +379,7 @@ Partial Public Class Form1
         If DevOptions < 65535 Then
             If Me.FlexibleBNCDelay Then
                 'If RegChDelta is set, the extract the new delay variables
-                BncDelayTauInt = (DevOptions Mod 2 ^ 9) + 13
+                BncDelayTauInt = (DevOptions Mod 2 ^ 9) + BNCDelayOffset
                 BncDelayClkExp = ((DevOptions Mod 2 ^ 13) >> 9)
                 ' Out-of-range values are skipped because assigning them to NumericUpDown.Value
                 ' throws. With the fixed range, delays above 140 are ignored.
@@ -391,7 +391,7 @@ Partial Public Class Form1
                 End If
             Else
                 'If RegChDelta is set, then extract the new delay variables
-                BncDelayTauInt = (DevOptions Mod 2 ^ 9) + 13
+                BncDelayTauInt = (DevOptions Mod 2 ^ 9) + BNCDelayOffset
                 BncDelayClkExp = 0
                 If BncDelayTauInt <= NumBoxBNCDelayTau.Maximum And BncDelayTauInt >= NumBoxBNCDelayTau.Minimum Then
                     NumBoxBNCDelayTau.Value = BncDelayTauInt

@@ -111,7 +111,7 @@ Partial Public Class Form1
             If CheckBoxSyncBNC1.Checked Then
                 Dim nAv As Integer = 0
                 ' Entered values of 13 or less become 0, and 20 becomes 7.
-                Dim BNCDelayTau As Integer = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - 13))
+                Dim BNCDelayTau As Integer = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - BNCDelayOffset))
                 Dim BNCDelayClockExp As Byte = CByte(NumBoxBNCDelayClkExp.Value)
                 If MeasDUT Then
                     ' Register 0x2E3 takes clock exponent × 512 + tau. Exponent 2 and tau 7 give
@@ -260,7 +260,7 @@ Partial Public Class Form1
             Comm.WriteRegister(DevPM, RegExtPowRef, 4096)
             Comm.WriteRegister(DevPM, RegPowerLeftShift, 4)
 
-            Dim BNCDelayTau As Integer = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - 13))
+            Dim BNCDelayTau As Integer = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - BNCDelayOffset))
             Dim BNCDelayClockExp As Byte = CByte(NumBoxBNCDelayClkExp.Value)
             Comm.WriteRegister(DevPM, &H2E3, CUShort(BNCDelayClockExp * 512 + BNCDelayTau))
 

@@ -318,7 +318,7 @@ Partial Public Class Form1
 
         Dim Delaytau As Integer, Delayclkexp As Byte
         '###RegBNCDelay 
-        Delaytau = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - 13))
+        Delaytau = CInt(Math.Max(0, NumBoxBNCDelayTau.Value - BNCDelayOffset))
         Delayclkexp = NumBoxBNCDelayClkExp.Value
         ' Packed as ClkExp * 512 + Tau, after Tau is lowered by 13 and floored at 0. Tau must stay
         ' below 512 or it carries into the exponent field. Example: Tau 113 and ClkExp 2 give 2 *
