@@ -75,15 +75,15 @@ Public Class SweepLU1000
             RichTextBox1.Text = ""
             Exit Sub
         End If
-        Dim EPS_Description As String = ComboBox_LU_List.Text
+        Dim LU_Description As String = ComboBox_LU_List.Text
         Dim DummyLU As UShort
         'Check if device is LU1000
-        If EPS_Description.StartsWith("LU1000") Then
+        If LU_Description.StartsWith("LU1000") Then
             Form1.LogString = Form1.LogString & vbCr
             Form1.LogString = Form1.LogString & "USB_Connect called at " & Date.Now.ToString("yyyy/MM/dd HH:mm:ss") & vbCr
-            Form1.LogString = Form1.LogString & "EPS_Description = " & EPS_Description & vbCr
+            Form1.LogString = Form1.LogString & "EPS_Description = " & LU_Description & vbCr
 
-            Form1.DevLU.DevDescr = EPS_Description
+            Form1.DevLU.DevDescr = LU_Description
             If Form1.Comm.USB_Connect(Form1.DevLU) <> 1 Then
                 MsgBox("Usb Connection failed." & vbCr & "Log:" & vbCr & Form1.USBLogString)
                 Exit Sub
@@ -112,7 +112,7 @@ Public Class SweepLU1000
             Form1.Comm.ReadRegister(Form1.DevLU, 64, FirmwareBCD)
             Form1.Comm.ReadRegister(Form1.DevLU, 2, NoOfLasers)
 
-            RichTextBox1.Text = EPS_Description
+            RichTextBox1.Text = LU_Description
             RichTextBox1.AppendText(vbLf & "Device Firmware Version: ")
             ' The firmware word holds four BCD digits, one per nibble, most significant first.
             ' Example: &H1234 shows as 1.2.3.4.
@@ -158,7 +158,7 @@ Public Class SweepLU1000
             Button_LU_Connect.Text = "Disconnect"
 
         Else
-            MsgBox("Invalid device name:" & vbCr & EPS_Description)
+            MsgBox("Invalid device name:" & vbCr & LU_Description)
 
         End If
 
