@@ -311,22 +311,21 @@ Public Class SweepLU1000
                         w.Write(wroteString(i1))
                     Next i1
 
-                    Dim TempSingle As Double = Form1.mJones(0, 0).Real
-                    Dim TempString As String = TempSingle.ToString
+                    Dim TempDouble As Double
 
                     ' CHG 20200131
 
                     wroteString = "jonesmat(:,:," & i & ") = ["
                     ' PlusSign supplies the sign of the imaginary part, so only its magnitude is
                     ' formatted, giving "(a + bi)".
-                    TempSingle = Math.Abs(Form1.mJones(0, 0).Imaginary)
-                    wroteString = wroteString & "(" & Form1.mJones(0, 0).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(0, 0).Imaginary) & TempSingle.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ")"
-                    TempSingle = Math.Abs(Form1.mJones(0, 1).Imaginary)
-                    wroteString = wroteString & "     (" & Form1.mJones(0, 1).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(0, 1).Imaginary) & TempSingle.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ");" & vbCr
-                    TempSingle = Math.Abs(Form1.mJones(1, 0).Imaginary)
-                    wroteString = wroteString & "                    (" & Form1.mJones(1, 0).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(1, 0).Imaginary) & " " & TempSingle.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ")"
-                    TempSingle = Math.Abs(Form1.mJones(1, 1).Imaginary)
-                    wroteString = wroteString & "     (" & Form1.mJones(1, 1).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(1, 1).Imaginary) & " " & TempSingle.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ")];" & vbCr
+                    TempDouble = Math.Abs(Form1.mJones(0, 0).Imaginary)
+                    wroteString = wroteString & "(" & Form1.mJones(0, 0).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(0, 0).Imaginary) & TempDouble.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ")"
+                    TempDouble = Math.Abs(Form1.mJones(0, 1).Imaginary)
+                    wroteString = wroteString & "     (" & Form1.mJones(0, 1).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(0, 1).Imaginary) & TempDouble.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ");" & vbCr
+                    TempDouble = Math.Abs(Form1.mJones(1, 0).Imaginary)
+                    wroteString = wroteString & "                    (" & Form1.mJones(1, 0).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(1, 0).Imaginary) & " " & TempDouble.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ")"
+                    TempDouble = Math.Abs(Form1.mJones(1, 1).Imaginary)
+                    wroteString = wroteString & "     (" & Form1.mJones(1, 1).Real.ToString("0.00000000", System.Globalization.CultureInfo.InvariantCulture) & " " & Form1.PlusSign(Form1.mJones(1, 1).Imaginary) & " " & TempDouble.ToString("0.00000000i", System.Globalization.CultureInfo.InvariantCulture) & ")];" & vbCr
                     For i1 = 0 To wroteString.Length - 1
                         w.Write(wroteString(i1))
                     Next i1
@@ -334,8 +333,8 @@ Public Class SweepLU1000
                     'Write total mean loss and PDL to file
 
                     ' CHG 20200202
-                    TempSingle = -10 * Math.Log10(Form1.mMueller.Item(0, 0))
-                    wroteString = "meanloss_db(" & i & ") = " & TempSingle.ToString("0.0000", System.Globalization.CultureInfo.InvariantCulture) & ";" & vbCr
+                    TempDouble = -10 * Math.Log10(Form1.mMueller.Item(0, 0))
+                    wroteString = "meanloss_db(" & i & ") = " & TempDouble.ToString("0.0000", System.Globalization.CultureInfo.InvariantCulture) & ";" & vbCr
                     For i1 = 0 To wroteString.Length - 1
                         w.Write(wroteString(i1))
                     Next i1
